@@ -1,0 +1,9 @@
+''' <summary>
+''' The menu: one button a drill, each opening the drill through its default instance, since the
+''' answer sheets read the drill's answers from there.
+''' </summary>
+Public Class Form1
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        Form11.Show()
+    End Sub
+End Class
