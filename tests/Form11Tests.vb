@@ -3,148 +3,54 @@
 ''' problems rest on.
 ''' </summary>
 Public Class Form11Tests
+    Private Shared ReadOnly drill As Func(Of Form) = Function() My.Forms.Form11
+
     <Fact>
     Sub MenuOpensForm11()
-        Run(Sub()
-                My.Forms.Form1.Show()
-                My.Forms.Form1.Button1.PerformClick()
-                Assert.True(My.Forms.Form11.Visible)
-            End Sub)
+        MenuOpens("Button1", drill)
     End Sub
 
     ''' <summary>
-    ''' Problems 1–4 answer in slots 1–4, problem 5 in 5 and 6, problem 6 in 7 and 8.
+    ''' Problems 1–4 answer in slots 1–4, problem 5 in 5 and 6, problem 6 in 7 and 8, each a length.
     ''' </summary>
     <Theory>
     <InlineData(1, 1, 1), InlineData(2, 2, 2), InlineData(3, 3, 3), InlineData(4, 4, 4), InlineData(5, 5, 6), InlineData(6, 7, 8)>
     Sub EachProblemFillsItsAnswerSlotsAndMonnum(problem As Integer, first As Integer, last As Integer)
-        Run(Sub()
-                Dim f = My.Forms.Form11
-                f.Show()
-                CType(f.Controls("Button" & problem), Button).PerformClick()
-                Assert.Equal(problem, f.monnum)
-                For s = 1 To 8
-                    If s >= first And s <= last Then
-                        Assert.True(Integer.Parse(f.monkotas(s)) > 0)
-                    Else
-                        Assert.Null(f.monkotas(s))
-                    End If
-                Next
-                Assert.True(Dark(f.PictureBox1.Image, New Rectangle(0, 0, 600, 600)) > 0)
-            End Sub)
+        ProblemFills(drill, problem, Enumerable.Range(first, last - first + 1).ToArray(), Function(a) Integer.Parse(a) > 0)
     End Sub
 
     ''' <summary>
-    ''' Before any problem monnum is 0 and nothing is drawn; problem 5 has a second line, y=, that
-    ''' problem 1 has not.
+    ''' Problem 5 answers x and y, on two lines.
     ''' </summary>
     <Fact>
-    Sub AnswerDrawsTheAnswerLinesOfTheProblemShown()
-        Run(Sub()
-                Dim f = My.Forms.Form11
-                f.Show()
-                Dim firstLine As New Rectangle(0, 45, 245, 35)
-                Dim secondLine As New Rectangle(0, 85, 245, 35)
-                f.Button7.PerformClick()
-                Assert.Equal(0, Dark(f.PictureBox3.Image, New Rectangle(0, 0, 245, 246)))
-                f.Button1.PerformClick()
-                f.Button7.PerformClick()
-                Assert.True(Dark(f.PictureBox3.Image, firstLine) > 0)
-                Assert.Equal(0, Dark(f.PictureBox3.Image, secondLine))
-                f.Button5.PerformClick()
-                f.Button7.PerformClick()
-                Assert.True(Dark(f.PictureBox3.Image, secondLine) > 0)
-            End Sub)
+    Sub AnswerDrawsTheAnswerOfTheProblemShown()
+        AnswerDraws(drill, 5, 2)
     End Sub
 
     <Fact>
-    Sub HintOpensForm15AndForm16WithTheirPictures()
-        Run(Sub()
-                Dim f = My.Forms.Form11
-                f.Show()
-                f.Button9.PerformClick()
-                Assert.True(My.Forms.Form15.Visible)
-                Assert.NotNull(My.Forms.Form15.PictureBox1.Image)
-                Assert.True(My.Forms.Form16.Visible)
-                Assert.NotNull(My.Forms.Form16.PictureBox1.Image)
-            End Sub)
+    Sub HintOpensForm15AndForm16()
+        HintOpens(drill, 1, Function() My.Forms.Form15, Function() My.Forms.Form16)
     End Sub
 
     <Fact>
-    Sub SixProblemSheetShowsTheCanvasAndTheAnswerSheetForm11sAnswers()
-        Run(Sub()
-                Dim f = My.Forms.Form11
-                f.Show()
-                f.Button8.PerformClick()
-                Assert.Equal(6, f.monnum)
-                Assert.True(My.Forms.Form12.Visible)
-                Assert.Same(f.canvas, My.Forms.Form12.PictureBox1.Image)
-                For Each x In {25, 675}
-                    For Each y In {0, 645, 1290}
-                        Assert.True(Dark(f.canvas, New Rectangle(x, y, 600, 80)) > 0)
-                    Next
-                Next
-                Dim sheet = My.Forms.Form13
-                Assert.True(sheet.Visible)
-                Dim copied = Field(Of String())(sheet, "monkotas")
-                For s = 1 To 8
-                    Assert.Equal(f.monkotas(s), copied(s))
-                Next
-                ' Row 1 holds answers 1–3 and row 2 answers 4–6, each cell 0.6 × its place on img3.
-                For Each cell In {0, 180, 360}
-                    Assert.True(Dark(sheet.PictureBox1.Image, New Rectangle(cell, 10, 150, 30)) > 0)
-                    Assert.True(Dark(sheet.PictureBox1.Image, New Rectangle(cell, 48, 150, 30)) > 0)
-                Next
-            End Sub)
+    Sub SixProblemsGoOnForm12AndTheirAnswersOnForm13()
+        SheetsShow(drill, Function() My.Forms.Form12, Function() My.Forms.Form13, 8,
+                   {New Point(0, 10), New Point(180, 10), New Point(360, 10), New Point(0, 48), New Point(180, 48), New Point(360, 48)})
     End Sub
 
     <Fact>
     Sub ClosingForm11ClosesItsSheetsAndHints()
-        Run(Sub()
-                Dim f = My.Forms.Form11
-                f.Show()
-                f.Button8.PerformClick()
-                f.Button9.PerformClick()
-                Dim opened As Form() = {My.Forms.Form12, My.Forms.Form13, My.Forms.Form15, My.Forms.Form16}
-                f.Close()
-                Assert.All(opened, Sub(w) Assert.True(w.IsDisposed))
-            End Sub)
+        ClosingCloses(drill, Function() My.Forms.Form12, Function() My.Forms.Form13, Function() My.Forms.Form15, Function() My.Forms.Form16)
     End Sub
 
     <Fact>
     Sub SheetsCaptureTheirPictureAndReachThePrintDialog()
-        Run(Sub()
-                Dim f = My.Forms.Form11
-                f.Show()
-                f.Button8.PerformClick()
-                Dim sheet = My.Forms.Form13
-                sheet.Refresh()
-                Application.DoEvents()
-                Using shot = sheet.CaptureControl(sheet.PictureBox1)
-                    Assert.Equal(sheet.PictureBox1.ClientSize, shot.Size)
-                    Assert.True(Dark(shot, New Rectangle(0, 0, 600, 93)) > 0)
-                End Using
-                Assert.Contains("Print", Assert.Single(Answering(Sub() sheet.Button1.PerformClick(), DialogResult.Cancel)))
-                Assert.True(sheet.Button1.Visible)
-                Assert.Contains("Print", Assert.Single(Answering(Sub() My.Forms.Form12.Button1.PerformClick(), DialogResult.Cancel)))
-            End Sub)
+        SheetsPrint(drill, Function() My.Forms.Form12, Function() My.Forms.Form13)
     End Sub
 
-    ''' <summary>
-    ''' Yes copies the figure and says so in a second message; No stops after the question. (Mono's
-    ''' clipboard keeps no object that SetDataObject is handed, so the copy itself is not read back.)
-    ''' </summary>
     <Fact>
     Sub ClickOnTheFigureCopiesItOnlyWhenAskedTo()
-        Run(Sub()
-                Dim f = My.Forms.Form11
-                f.Show()
-                f.Button1.PerformClick()
-                Dim click = Sub() GetType(Form11).GetMethod("PictureBox1_MouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                    Invoke(f, {f.PictureBox1, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
-                Assert.Single(Answering(click, DialogResult.No, DialogResult.OK))
-                Assert.Equal(2, Answering(click, DialogResult.Yes, DialogResult.OK).Count)
-            End Sub)
+        ClickCopies(drill)
     End Sub
 
     ''' <summary>
