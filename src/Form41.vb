@@ -2999,6 +2999,7 @@ Public Class Form41
         Form46.Close()
         Form47.Close()
         Form48.Close()
+        Form49.Close()
         Form36.Close()
 
     End Sub
