@@ -2011,9 +2011,8 @@ over1:
                     dr = nr * tr - nd * tr1
                     nd = tr1 * (nd + nr)
                     tt = 1
-                    ' Keeps the largest value from 1 to 500 that divides all three parts; a larger
-                    ' common divisor is not found.
-                    For i = 1 To 500
+                    ' Keeps the largest value up to nd that divides all three parts.
+                    For i = 1 To nd
                         If nd Mod i = 0 And dr Mod i = 0 And dd Mod i = 0 Then
                             tt = i
                         End If
@@ -2028,7 +2027,7 @@ over1:
                     dr = nd * tr1 - nr * tr
                     nd = nr * tt
                     tt = 1
-                    For i = 1 To 500
+                    For i = 1 To nd
                         If nd Mod i = 0 And dr Mod i = 0 And dd Mod i = 0 Then
                             tt = i
                         End If
