@@ -164,4 +164,14 @@ Friend Module Drills
                 Assert.Equal(2, Answering(clickFigure, DialogResult.Yes, DialogResult.OK).Count)
             End Sub)
     End Sub
+
+    ''' <summary>
+    ''' The whole numbers of a ratio or fraction answer share no factor.
+    ''' </summary>
+    Sub AssertLowestTerms(answer As String)
+        Dim terms = Text.RegularExpressions.Regex.Matches(answer, "\d+").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) Integer.Parse(m.Value)).ToList()
+        For p = 2 To If(terms.Count > 1, terms.Min(), 1)
+            Assert.False(terms.All(Function(t) t Mod p = 0), answer)
+        Next
+    End Sub
 End Module

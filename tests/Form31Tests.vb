@@ -69,16 +69,8 @@ Public Class Form31Tests
                 Dim f As New Form31()
                 For k = 1 To 40
                     f.mon2()
-                    Dim m = Text.RegularExpressions.Regex.Match(f.monkotas(2), "^#(\d+)/(\d+)#$")
-                    If m.Success Then
-                        Dim n = Integer.Parse(m.Groups(1).Value), d = Integer.Parse(m.Groups(2).Value)
-                        Assert.True(n < 100)
-                        For p = 2 To d
-                            Assert.False(n Mod p = 0 And d Mod p = 0, f.monkotas(2))
-                        Next
-                    Else
-                        Assert.True(Integer.Parse(f.monkotas(2)) > 0)
-                    End If
+                    Assert.Matches("^(\d+|#\d{1,2}/\d+#)$", f.monkotas(2))
+                    AssertLowestTerms(f.monkotas(2))
                 Next
             End Sub)
     End Sub

@@ -79,14 +79,8 @@ Public Class Form41Tests
                 For k = 1 To 30
                     f.mon3()
                     f.mon4()
-                    For Each answer In {f.monkotas(3), f.monkotas(4)}
-                        Dim terms = Regex.Matches(answer, "\d+").Cast(Of Match)().Select(Function(m) Integer.Parse(m.Value)).ToList()
-                        If terms.Count > 1 Then
-                            For p = 2 To terms.Min()
-                                Assert.False(terms.All(Function(t) t Mod p = 0), answer)
-                            Next
-                        End If
-                    Next
+                    AssertLowestTerms(f.monkotas(3))
+                    AssertLowestTerms(f.monkotas(4))
                 Next
             End Sub)
     End Sub
