@@ -1597,10 +1597,8 @@ Public Class Form11
                 Select Case fugo
                     Case = 0
                     Case = 1
-                        g4.DrawString(st, fnt, Brushes.Black, bbk, 13)
                         bbk = st.Length * 14
                     Case = 2
-                        g4.DrawString(st, fnt, Brushes.Black, bbk, 13)
                         bbk = st.Length * 14
                     Case = 3
                 End Select

@@ -1832,10 +1832,8 @@ Public Class Form21
                 Select Case fugo
                     Case 0
                     Case 1
-                        g4.DrawString(hh, fnt, Brushes.Black, totyu, 13)
                         totyu = hh.Length * 14
                     Case 2
-                        g4.DrawString(hh, fnt, Brushes.Black, totyu, 13)
                         totyu = hh.Length * 14
                     Case 3
                 End Select

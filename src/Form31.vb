@@ -1902,10 +1902,8 @@ Public Class Form31
                 Select Case fugo
                     Case 0 '無記入
                     Case 1
-                        g4.DrawString(str3, fnt, Brushes.Black, nax, 13) '符号
                         nax = str3.Length * 14
                     Case 2
-                        g4.DrawString(str3, fnt, Brushes.Black, nax, 13) '符号
                         nax = str3.Length * 14
                     Case 3
                         '空白

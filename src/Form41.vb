@@ -1769,10 +1769,8 @@ Public Class Form41
                 Select Case fugo
                     Case 0
                     Case 1
-                        g4.DrawString(znum1, fnt, Brushes.Black, bunsuba, 13)
                         bunsuba = znum1.Length * 14
                     Case 2
-                        g4.DrawString(znum1, fnt, Brushes.Black, bunsuba, 13)
                         bunsuba = znum1.Length * 14
                     Case 3
                 End Select

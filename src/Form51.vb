@@ -1627,10 +1627,8 @@ Public Class Form51
                 Select Case fugo
                     Case 0
                     Case 1
-                        g4.DrawString(BB1, fnt, Brushes.Black, x1, 13)
                         x1 = BB1.Length * 14
                     Case 2
-                        g4.DrawString(BB1, fnt, Brushes.Black, x1, 13)
                         x1 = BB1.Length * 14
                     Case 3
                 End Select

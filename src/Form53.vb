@@ -601,10 +601,8 @@ Public Class Form53
                 Select Case fugo
                     Case 0
                     Case 1
-                        g4.DrawString(bbs, fnt, Brushes.Black, moji, 13)
                         moji = bbs.Length * 14
                     Case 2
-                        g4.DrawString(bbs, fnt, Brushes.Black, moji, 13)
                         moji = bbs.Length * 14
                     Case 3
                 End Select

@@ -1685,10 +1685,8 @@ Public Class Form61
                 Select Case fugo
                     Case 0
                     Case 1
-                        g4.DrawString(myu, fnt, Brushes.Black, soc, 13)
                         soc = myu.Length * 14
                     Case 2
-                        g4.DrawString(myu, fnt, Brushes.Black, soc, 13)
                         soc = myu.Length * 14
                     Case 3
                 End Select

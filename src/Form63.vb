@@ -606,10 +606,8 @@ Public Class Form63
                     Case 0
                         '何もしない
                     Case 1
-                        g4.DrawString(bb1, fnt, Brushes.Black, kekka, 13)
                         kekka = bb1.Length * 14
                     Case 2
-                        g4.DrawString(bb1, fnt, Brushes.Black, kekka, 13)
                         kekka = bb1.Length * 14
                     Case 3
                 End Select

@@ -149,6 +149,20 @@ Friend Module Drills
     End Sub
 
     ''' <summary>
+    ''' ruto1 folds a root of 1 into the whole number, so 2 + √1 and 5 - √1 over 1 are each drawn
+    ''' as one digit, 14 px wide.
+    ''' </summary>
+    Sub RootOfOneFoldsIntoOneDigit(form As Func(Of Form))
+        Run(Sub()
+                Dim f As Object = form()
+                For Each whole In {2, 5}
+                    Assert.Equal(14, CInt(f.ruto1(0, 0, whole, If(whole = 2, 1, 2), 1, 1, 1)))
+                    Assert.Equal(0, Dark(Field(Of Bitmap)(f, "img4"), New Rectangle(20, 0, 380, 50)))
+                Next
+            End Sub)
+    End Sub
+
+    ''' <summary>
     ''' A click on the figure asks first: Yes copies it and says so in a second message, No stops.
     ''' (Mono's clipboard keeps no object that SetDataObject is handed, so the copy is not read back.)
     ''' </summary>

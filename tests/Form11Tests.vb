@@ -103,4 +103,9 @@ Public Class Form11Tests
                 Assert.Equal(17, Dark(img, New Rectangle(124, 313, 17, 1)))
             End Sub)
     End Sub
+
+    <Fact>
+    Sub Form11Ruto1DrawsARootOfOneFoldedOnce()
+        RootOfOneFoldsIntoOneDigit(Function() New Form11())
+    End Sub
 End Class

@@ -78,4 +78,9 @@ Public Class Form21Tests
                 Assert.Equal({0, 200, 300}, f.Kouten(100, 480, 300, 120, 100, 300, 500, 300))
             End Sub)
     End Sub
+
+    <Fact>
+    Sub Form21Ruto1DrawsARootOfOneFoldedOnce()
+        RootOfOneFoldsIntoOneDigit(Function() New Form21())
+    End Sub
 End Class

@@ -85,4 +85,9 @@ Public Class Form31Tests
                 Assert.Equal({0, 300, 330}, f.Kouten(100, 530, 400, 230, 500, 530, 200, 230))
             End Sub)
     End Sub
+
+    <Fact>
+    Sub Form31Ruto1DrawsARootOfOneFoldedOnce()
+        RootOfOneFoldsIntoOneDigit(Function() New Form31())
+    End Sub
 End Class

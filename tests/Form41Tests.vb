@@ -84,4 +84,9 @@ Public Class Form41Tests
                 Next
             End Sub)
     End Sub
+
+    <Fact>
+    Sub Form41Ruto1DrawsARootOfOneFoldedOnce()
+        RootOfOneFoldsIntoOneDigit(Function() New Form41())
+    End Sub
 End Class

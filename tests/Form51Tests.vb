@@ -98,4 +98,14 @@ Public Class Form51Tests
                 Next
             End Sub)
     End Sub
+
+    <Fact>
+    Sub Form51Ruto1DrawsARootOfOneFoldedOnce()
+        RootOfOneFoldsIntoOneDigit(Function() New Form51())
+    End Sub
+
+    <Fact>
+    Sub Form53Ruto1DrawsARootOfOneFoldedOnce()
+        RootOfOneFoldsIntoOneDigit(Function() New Form53())
+    End Sub
 End Class

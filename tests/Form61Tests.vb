@@ -99,4 +99,14 @@ Public Class Form61Tests
                 Assert.Equal({0, 5, 5}, f.Tkten(0, 0, 10, 10, 0, 10))
             End Sub)
     End Sub
+
+    <Fact>
+    Sub Form61Ruto1DrawsARootOfOneFoldedOnce()
+        RootOfOneFoldsIntoOneDigit(Function() New Form61())
+    End Sub
+
+    <Fact>
+    Sub Form63Ruto1DrawsARootOfOneFoldedOnce()
+        RootOfOneFoldsIntoOneDigit(Function() New Form63())
+    End Sub
 End Class
