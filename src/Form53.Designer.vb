@@ -269,7 +269,7 @@ Partial Class Form53
         Me.Label12.Name = "Label12"
         Me.Label12.Size = New System.Drawing.Size(94, 24)
         Me.Label12.TabIndex = 641
-        Me.Label12.Text = "BE//BC"
+        Me.Label12.Text = "DE//BC"
         '
         'Label13
         '

@@ -108,4 +108,12 @@ Public Class Form51Tests
     Sub Form53Ruto1DrawsARootOfOneFoldedOnce()
         RootOfOneFoldsIntoOneDigit(Function() New Form53())
     End Sub
+
+    ''' <summary>
+    ''' Form53 states the midpoint theorem with DE, the segment joining the midpoints, parallel to BC.
+    ''' </summary>
+    <Fact>
+    Sub Form53StatesTheMidpointTheoremWithDEParallelToBC()
+        Run(Sub() Assert.Equal("DE//BC", New Form53().Label12.Text))
+    End Sub
 End Class
