@@ -88,6 +88,7 @@ Public Class Form32
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Button1.Hide()
         BackColor = Color.White
+        Refresh()
         PrintForm(Me)
         BackColor = SystemColors.Control
         Button1.Show()

@@ -128,6 +128,7 @@ Public Class Form63
         ' printing ends.
         Me.Button1.Hide() '<-----印刷指示ボタンを消す
         Me.BackColor = Color.White
+        Me.Refresh()
         PrintForm(Me)
         Me.BackColor = SystemColors.Control
         Me.Button1.Show()
