@@ -2271,7 +2271,7 @@ Public Class Form11
             b2 = 2
             b4 = 1
         End If
-        Select Case 3
+        Select Case rnd.Next(0, 4)
             Case 0
                 Senatai(xx(11), yy(11), xx(12), yy(12), sa, b1, aa.ToString, True, 1, True)
                 Senatai(xx(12), yy(12), xx(13), yy(13), sa, b2, bb.ToString, True, 1, True)
@@ -2412,18 +2412,18 @@ Public Class Form11
                 monkotas(4) = bb.ToString
             Case 3
                 ' Both whole segments are given, so c1 places the ℓ–n bracket on the first
-                ' transversal and sy places the one on the second. sy starts at 0 when no test
-                ' matches, and Senatailong treats any value other than 1 as the second side.
+                ' transversal and sy places the one on the second, first on the sides that lie
+                ' farther apart.
                 tyo11 = Senlonghyouji(xx(11), yy(11), xx(13), yy(13), 1)
                 tyo12 = Senlonghyouji(xx(11), yy(11), xx(13), yy(13), 2)
                 tyo13 = Senlonghyouji(xx(14), yy(14), xx(16), yy(16), 1)
                 tyo14 = Senlonghyouji(xx(14), yy(14), xx(16), yy(16), 2)
                 If Math.Abs(tyo11(1) - tyo14(1)) > Math.Abs(tyo12(1) - tyo13(1)) Then
                     c1 = 1
-                    c1 = 2
+                    sy = 2
                 Else
                     c1 = 2
-                    c1 = 1
+                    sy = 1
                 End If
                 ' Each test moves the whole-segment label to side 2 when it lands near a side-1
                 ' short label, and to side 1 in the opposite case. Later tests override earlier
