@@ -2726,7 +2726,7 @@ Public Class Form11
         Dim stx As String
         Do
             ' The scale is chosen again on every pass of the loop.
-            Select Case rnd.Next(0, 4)
+            Select Case rnd.Next(0, 7)
                 Case 0
                     npp = 2
                 Case 1
