@@ -2351,7 +2351,7 @@ Public Class Form61
         ' Every triangle here is similar to ABC, and meio:meio1 is the similarity ratio of the
         ' chosen pair; the area ratio is its square. For EBF:ABC with AB = 5: BD = 16/5 and BE =
         ' 64/25, so the ratio is 64:125 and the answer is 4096:15625.
-        Select Case rnd.Next(0, 5)
+        Select Case rnd.Next(0, 6)
             Case 0
                 myu1 = "△EBFと△CDE"
                 myu2 = "△EBF:△CDE"
