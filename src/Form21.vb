@@ -124,7 +124,7 @@ Public Class Form21
         ' bottom, and each token branch appends spaces to make up for the extra characters it
         ' takes. Those spaces are drawn as blanks at the end.
         For j As Integer = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, j) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + totyu, yy - 6)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     totyu = totyu + 22
@@ -364,7 +364,7 @@ Public Class Form21
         syugi = 0
         Dim p As Integer
         For j As Integer = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, j) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + totyu, yy - 6)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     totyu = totyu + 22

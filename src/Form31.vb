@@ -139,7 +139,7 @@ Public Class Form31
         For i = 1 To st.Length
             ' Variable letters are drawn in the italic font, 6 px higher. m and w advance 22 px,
             ' other letters 15, and each counts as one unit.
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then '数式
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then '数式
                 g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + c, yy - 6)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then c += 22 Else c += 15
                 d += 1
@@ -351,7 +351,7 @@ Public Class Form31
         d = 0 'ドットサイズ
 
         For i = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then '数式
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then '数式
                 g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + c, yy - 6)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then c += 22 Else c += 15
                 d += 1

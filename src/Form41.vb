@@ -108,7 +108,7 @@ Public Class Form41
         For k = 1 To st.Length
             ' A Latin letter is set in italic Times, 6 px higher than the Mincho text. m and w
             ' advance 22 px and other letters 15 px.
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, k) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + mx, yy - 6)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     mx = mx + 22
@@ -322,7 +322,7 @@ Public Class Form41
         mx = 0 '１行の文字長さ
         nx = 0 '１行の文字数
         For k = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, k) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + mx, yy - 6)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     mx = mx + 22

@@ -116,7 +116,7 @@ Public Class Form43
         mx = 0 '１行の文字長さ
         nx = 0 '１行の文字数
         For k = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, k) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + mx, yy - 6)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     mx = mx + 22

@@ -97,7 +97,7 @@ Public Class Form51
         ' character from the front. The markup branches consume several characters at once and
         ' append spaces, so later passes still find characters; those passes draw blanks.
         For i = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + xs, yy - 6)
                 ' m and w are wider in the italic Times face, so they advance 22 px instead of 15.
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
@@ -331,7 +331,7 @@ Public Class Form51
         xs = 0 'x座標
         ss = 0
         For i = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + xs, yy - 6)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     xs = xs + 22
