@@ -169,7 +169,7 @@ Public Class Form11
                 g.DrawString(ko, fnt, Brushes.Black, xx + i + 3, yy)
                 i = i + ko.Length * 16
                 j = j + ko.Length
-                g.DrawArc(pen1b, i - ko.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + i - ko.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
                 g.DrawString("+", fnt, Brushes.Black, xx + i + 3, yy - 2)
                 g.DrawString("-", fnt, Brushes.Black, xx + i + 3, yy + 8)
@@ -364,7 +364,7 @@ Public Class Form11
                 g3.DrawString(ko, fnt, Brushes.Black, xx + i + 3, yy)
                 i = i + ko.Length * 16
                 j = j + ko.Length
-                g3.DrawArc(pen1b, i - ko.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + i - ko.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + i + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + i + 3, yy + 8)

@@ -180,7 +180,7 @@ Public Class Form23
                                 g3.DrawString(mae, fnt, Brushes.Black, xx + totyu + 3, yy)
                                 totyu = totyu + mae.Length * 16
                                 syugi = syugi + mae.Length
-                                g3.DrawArc(pen1b, totyu - mae.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                g3.DrawArc(pen1b, xx + totyu - mae.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
                             Else
                                 If Strings.Left(st, 1) = "Æ" Then

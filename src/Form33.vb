@@ -167,7 +167,7 @@ Public Class Form33
                 g3.DrawString(bbb, fnt, Brushes.Black, xx + c + 3, yy)
                 c = c + bbb.Length * 16
                 d += bbb.Length
-                g3.DrawArc(pen1b, c - bbb.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + c - bbb.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + c + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + c + 3, yy + 8)

@@ -168,7 +168,7 @@ Public Class Form43
                 g3.DrawString(s, fnt, Brushes.Black, xx + mx + 3, yy)
                 mx = mx + s.Length * 16
                 nx = nx + s.Length
-                g3.DrawArc(pen1b, mx - s.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + mx - s.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + mx + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + mx + 3, yy + 8)

@@ -157,7 +157,7 @@ Public Class Form51
                 g.DrawString(ruto, fnt, Brushes.Black, xx + xs + 3, yy)
                 xs = xs + ruto.Length * 16
                 ss = ss + ruto.Length
-                g.DrawArc(pen1b, xs - (ruto.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + xs - (ruto.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "£" Then
                 st = st.Remove(0, 1) + "   "
@@ -381,7 +381,7 @@ Public Class Form51
                 g3.DrawString(ruto, fnt, Brushes.Black, xx + xs + 3, yy)
                 xs = xs + ruto.Length * 16
                 ss = ss + ruto.Length
-                g3.DrawArc(pen1b, xs - (ruto.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + xs - (ruto.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + xs + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + xs + 3, yy + 8)

@@ -226,7 +226,7 @@ Public Class Form53
                 g.DrawString(sita, fnt, Brushes.Black, xx + moji + 3, yy)
                 moji = moji + sita.Length * 16
                 ato = ato + sita.Length
-                g.DrawArc(pen1b, moji - sita.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + moji - sita.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' "Æ" is drawn as a plus-minus sign: a + with a - 10 px below it.
@@ -435,7 +435,7 @@ Public Class Form53
                 g3.DrawString(sita, fnt, Brushes.Black, xx + moji + 3, yy)
                 moji = moji + sita.Length * 16
                 ato = ato + sita.Length
-                g3.DrawArc(pen1b, moji - sita.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + moji - sita.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + moji + 3, yy - 2)

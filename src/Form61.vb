@@ -176,7 +176,7 @@ Public Class Form61
                 g.DrawString(gb, fnt, Brushes.Black, xx + mx + 3, yy)
                 mx += gb.Length * 16
                 xl += gb.Length
-                g.DrawArc(pen1b, mx - gb.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + mx - gb.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "£" Then
                 st = st.Remove(0, 1) & "   "
                 gas = st.IndexOf("£")
@@ -402,7 +402,7 @@ Public Class Form61
                 g3.DrawString(gb, fnt, Brushes.Black, xx + mx + 3, yy)
                 mx += gb.Length * 16
                 xl += gb.Length
-                g3.DrawArc(pen1b, mx - gb.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + mx - gb.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + mx + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + mx + 3, yy + 8)
