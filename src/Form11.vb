@@ -748,9 +748,9 @@ Public Class Form11
                         If moji2 <> 0 Then
                             g.DrawLine(pen2b, moji2, ccy - 12 + 2, hosenx, ccy - 12 + 1)
                         End If
+                        g.DrawString(sty, fnt1, Brushes.Black, ccxx + 5, ccy - 12)
                     End If
                 End If
-                g.DrawString(sty, fnt1, Brushes.Black, ccxx + 5, ccy - 12)
                 ' kyori / bai is converted to Integer by rounding to nearest, with ties going to
                 ' the even number. 150 px at bai 8 gives 18.75, which becomes 19. kyori itself is
                 ' already the rounded pixel length.
@@ -1021,9 +1021,9 @@ Public Class Form11
                         If moji2 <> 0 Then
                             g.DrawLine(pen2b, moji2, ccy - 12 + 2, hosenx, ccy - 12 + 1)
                         End If
+                        g.DrawString(sty, fnt1, Brushes.Black, ccxx + 5, ccy - 12)
                     End If
                 End If
-                g.DrawString(sty, fnt1, Brushes.Black, ccxx + 5, ccy - 12)
                 Senatailong = kyori / bai
             Case 1
                 stm = Math.Round(kyori / bai).ToString

@@ -865,9 +865,9 @@ Public Class Form21
                         If kurosenX <> 0 Then
                             g.DrawLine(pen2b, kurosenX, yyasi - 12 + 2, ewasi, yyasi - 12 + 1)
                         End If
+                        g.DrawString(hh, fnt1, Brushes.Black, japanX + 5, yyasi - 12)
                     End If
                 End If
-                g.DrawString(hh, fnt1, Brushes.Black, japanX + 5, yyasi - 12)
 
                 Senatai = rentyoku / bai
 
@@ -1156,9 +1156,9 @@ Public Class Form21
                         If kurosenX <> 0 Then
                             g.DrawLine(pen2b, kurosenX, yyasi - 12 + 2, ewasi, yyasi - 12 + 1)
                         End If
+                        g.DrawString(hh, fnt1, Brushes.Black, japanX + 5, yyasi - 12)
                     End If
                 End If
-                g.DrawString(hh, fnt1, Brushes.Black, japanX + 5, yyasi - 12)
 
                 Senatailong = rentyoku / bai
 

@@ -869,9 +869,9 @@ Public Class Form31
                         Next
                         rbb = rax + 7
                         If bb <> 0 Then g.DrawLine(pen2b, bb, ryy - 12 + 2, rbb, ryy - 12 + 1)
+                        g.DrawString(kotae, fnt1, Brushes.Black, rax + 5, (ryy - 12))
                     End If
                 End If
-                g.DrawString(kotae, fnt1, Brushes.Black, rax + 5, (ryy - 12))
                 ' Mode 0 returns centimetres rounded with banker's rounding, the same as mode 1.
                 Senatai = Math.Round(len1 / bai)
             Case 1
@@ -1167,9 +1167,9 @@ Public Class Form31
                         Next
                         rbb = rax + 7
                         If bb <> 0 Then g.DrawLine(pen2b, bb, ryy - 12 + 2, rbb, ryy - 12 + 1)
+                        g.DrawString(kotae, fnt1, Brushes.Black, rax + 5, (ryy - 12))
                     End If
                 End If
-                g.DrawString(kotae, fnt1, Brushes.Black, rax + 5, (ryy - 12))
                 Senatailong = Math.Round(len1 / bai)
             Case 1
                 kotae0 = Math.Round(len1 / bai).ToString

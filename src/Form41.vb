@@ -804,9 +804,9 @@ Public Class Form41
 
                         End If
 
+                        g.DrawString(hst, fnt1, Brushes.Black, zx + 5, cy1 - 12)
                     End If
                 End If
-                g.DrawString(hst, fnt1, Brushes.Black, zx + 5, cy1 - 12)
 
                 Senatai = nbun / bai
 
@@ -1112,9 +1112,9 @@ Public Class Form41
 
                         End If
 
+                        g.DrawString(hst, fnt1, Brushes.Black, zx + 5, cy1 - 12)
                     End If
                 End If
-                g.DrawString(hst, fnt1, Brushes.Black, zx + 5, cy1 - 12)
 
                 Senatailong = nbun / bai
 

@@ -771,9 +771,9 @@ Public Class Form51
                         If rx <> 0 Then
                             g.DrawLine(pen2b, rx, hy - 12 + 2, ty, hy - 12 + 1)
                         End If
+                        g.DrawString(sen1, fnt1, Brushes.Black, tx + 5, hy - 12)
                     End If
                 End If
-                g.DrawString(sen1, fnt1, Brushes.Black, tx + 5, hy - 12)
                 Senatai = seil / bai
             Case 1
                 ' Math.Round rounds half to even. Storing seil/bai in the Integer result does the
@@ -1046,9 +1046,9 @@ Public Class Form51
                         If rx <> 0 Then
                             g.DrawLine(pen2b, rx, hy - 12 + 2, ty, hy - 12 + 1)
                         End If
+                        g.DrawString(sen1, fnt1, Brushes.Black, tx + 5, hy - 12)
                     End If
                 End If
-                g.DrawString(sen1, fnt1, Brushes.Black, tx + 5, hy - 12)
                 Senatailong = seil / bai
             Case 1
                 cst = Math.Round(seil / bai).ToString

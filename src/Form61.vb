@@ -808,9 +808,9 @@ Public Class Form61
                         If rtx <> 0 Then
                             g.DrawLine(pen2b, rtx, ly - 12 + 2, rte, ly - 12 + 1)
                         End If
+                        g.DrawString(h, fnt1, Brushes.Black, px + 5, ly - 12)
                     End If
                 End If
-                g.DrawString(h, fnt1, Brushes.Black, px + 5, ly - 12)
                 Senatai = (hr) / bai
             Case 1
                 m = Math.Round(hr / bai).ToString
@@ -1078,9 +1078,9 @@ Public Class Form61
                         If rtx <> 0 Then
                             g.DrawLine(pen2b, rtx, ly - 12 + 2, rte, ly - 12 + 1)
                         End If
+                        g.DrawString(h, fnt1, Brushes.Black, px + 5, ly - 12)
                     End If
                 End If
-                g.DrawString(h, fnt1, Brushes.Black, px + 5, ly - 12)
                 Senatailong = (hr) / bai
             Case 1
                 m = Math.Round(hr / bai).ToString
