@@ -932,7 +932,6 @@ Public Class Form31
                                     g.DrawString(str2.ToString, fnt1, Brushes.Black, rax + rrny + 5, 23 + rbb - 12)
                                     ll = str2.ToString.Length * 13 + 5
                                     g.DrawLine(pen2b, rax + rrny + 5, 25 + rbb - 12, rax + rrny + ll + 7, 25 + rbb - 12)
-                                    rrny = rrny + ll + 7 + 5
                                     rra = rra + str2.ToString.Length + 1
 
                                 Else
@@ -1221,7 +1220,6 @@ Public Class Form31
                                     g.DrawString(str2.ToString, fnt1, Brushes.Black, rax + rrny + 5, 23 + rbb - 12)
                                     ll = str2.ToString.Length * 13 + 5
                                     g.DrawLine(pen2b, rax + rrny + 5, 25 + rbb - 12, rax + rrny + ll + 7, 25 + rbb - 12)
-                                    rrny = rrny + ll + 7 + 5
                                     rra = rra + str2.ToString.Length + 1
                                 Else
                                     rbx = (str1.ToString.Length - str2.ToString.Length) * 7
