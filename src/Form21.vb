@@ -616,111 +616,111 @@ Public Class Form21
         Return kou
     End Function
     ''' <summary>
-    ''' Solid-pen form of Senatai's curve, with control angles of 1.3, 1.2 and 1 × ka. The label is
-    ''' Math.Round(rentyoku / bai) when bai is positive and sh otherwise, plus "cm" when sen is
+    ''' Solid-pen form of Senatai's curve, with control angles of 1.3, 1.2 and 1 × kaku. The label
+    ''' is Math.Round(kyori / bai) when bai is positive and sh otherwise, plus "cm" when sen is
     ''' True. It gets neither the √1000 stretch nor the 20 px shift.
     ''' </summary>
     Sub senho3(ax As Integer, ay As Integer, bx As Integer, by As Integer, bai As Integer, syurui As Integer, sh As String, sen As Boolean)
-        Dim dointen As Single = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        Dim bb As Single = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
         Dim mozi As String
-        Dim hh As String = ""
-        Dim rentyoku As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim tti As Integer = rentyoku / 7
-        Dim tti2 As Integer = rentyoku * 2 / 7
-        Dim tti3 As Integer = rentyoku * 3 / 7
-        Dim ka As Single = Math.Abs(Math.Atan2(80, rentyoku) * 180 / Math.PI)
-        Dim ka2 As Single = Math.Abs(Math.Atan2(110, rentyoku) * 180 / Math.PI)
-        Dim c1x, c2x, c3x, dc1x, dc2x, dc3x, c1y, c2y, c3y, dc1y, dc2y, dc3y As Integer
-        Dim xwasi, yyasi As Integer
+        Dim sty As String = ""
+        Dim kyori As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
+        Dim kaku As Single = Math.Abs(Math.Atan2(80, kyori) * 180 / Math.PI)
+        Dim kaku2 As Single = Math.Abs(Math.Atan2(110, kyori) * 180 / Math.PI)
+        Dim aax, bbx, ccx, ddx, eex, ffx, aay, bby, ccy, ddy, eey, ffy As Integer
+        Dim hx, hy As Integer
         If syurui = 1 Then
-            c1x = ax + tti * Math.Cos((dointen + ka * 1.3) / 180 * Math.PI)
-            c1y = ay + tti * Math.Sin((dointen + ka * 1.3) / 180 * Math.PI)
-            c2x = ax + tti2 * Math.Cos((dointen + ka * 1.2) / 180 * Math.PI)
-            c2y = ay + tti2 * Math.Sin((dointen + ka * 1.2) / 180 * Math.PI)
-            c3x = ax + tti3 * Math.Cos((dointen + ka * 1) / 180 * Math.PI)
-            c3y = ay + tti3 * Math.Sin((dointen + ka * 1) / 180 * Math.PI)
-            dc1x = bx + tti3 * Math.Cos((180 + dointen - ka * 1) / 180 * Math.PI)
-            dc1y = by + tti3 * Math.Sin((180 + dointen - ka * 1) / 180 * Math.PI)
-            dc2x = bx + tti2 * Math.Cos((180 + dointen - ka * 1.2) / 180 * Math.PI)
-            dc2y = by + tti2 * Math.Sin((180 + dointen - ka * 1.2) / 180 * Math.PI)
-            dc3x = bx + tti * Math.Cos((180 + dointen - ka * 1.3) / 180 * Math.PI)
-            dc3y = by + tti * Math.Sin((180 + dointen - ka * 1.3) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb + kaku * 1.3) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb + kaku * 1.3) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb + kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb + kaku * 1.2) / 180 * Math.PI)
+            ccx = ax + kyori3 * Math.Cos((bb + kaku * 1) / 180 * Math.PI)
+            ccy = ay + kyori3 * Math.Sin((bb + kaku * 1) / 180 * Math.PI)
+            ddx = bx + kyori3 * Math.Cos((180 + bb - kaku * 1) / 180 * Math.PI)
+            ddy = by + kyori3 * Math.Sin((180 + bb - kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori4 * Math.Cos((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            eey = by + kyori4 * Math.Sin((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ffx = bx + kyori5 * Math.Cos((180 + bb - kaku * 1.3) / 180 * Math.PI)
+            ffy = by + kyori5 * Math.Sin((180 + bb - kaku * 1.3) / 180 * Math.PI)
 
-            Dim x1sita As Integer = ax + tti3 * Math.Cos((dointen + ka2 * 1) / 180 * Math.PI)
-            Dim y1sita As Integer = ay + tti3 * Math.Sin((dointen + ka2 * 1) / 180 * Math.PI)
+            Dim ggx As Integer = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            Dim ggy As Integer = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
 
-            Dim x2sita As Integer = bx + tti3 * Math.Cos((180 + dointen - ka2 * 1) / 180 * Math.PI)
-            Dim y2sita As Integer = by + tti3 * Math.Sin((180 + dointen - ka2 * 1) / 180 * Math.PI)
+            Dim hhx As Integer = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            Dim hhy As Integer = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
 
 
-            xwasi = (x1sita + x2sita) / 2
-            yyasi = (y1sita + y2sita) / 2
+            hx = (ggx + hhx) / 2
+            hy = (ggy + hhy) / 2
 
 
         Else
-            c1x = ax + tti * Math.Cos((dointen - ka * 1.3) / 180 * Math.PI)
-            c1y = ay + tti * Math.Sin((dointen - ka * 1.3) / 180 * Math.PI)
-            c2x = ax + tti2 * Math.Cos((dointen - ka * 1.2) / 180 * Math.PI)
-            c2y = ay + tti2 * Math.Sin((dointen - ka * 1.2) / 180 * Math.PI)
-            c3x = ax + tti3 * Math.Cos((dointen - ka * 1) / 180 * Math.PI)
-            c3y = ay + tti3 * Math.Sin((dointen - ka * 1) / 180 * Math.PI)
-            dc1x = bx + tti3 * Math.Cos((180 + dointen + ka * 1) / 180 * Math.PI)
-            dc1y = by + tti3 * Math.Sin((180 + dointen + ka * 1) / 180 * Math.PI)
-            dc2x = bx + tti2 * Math.Cos((180 + dointen + ka * 1.2) / 180 * Math.PI)
-            dc2y = by + tti2 * Math.Sin((180 + dointen + ka * 1.2) / 180 * Math.PI)
-            dc3x = bx + tti * Math.Cos((180 + dointen + ka * 1.3) / 180 * Math.PI)
-            dc3y = by + tti * Math.Sin((180 + dointen + ka * 1.3) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb - kaku * 1.3) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb - kaku * 1.3) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb - kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb - kaku * 1.2) / 180 * Math.PI)
+            ccx = ax + kyori3 * Math.Cos((bb - kaku * 1) / 180 * Math.PI)
+            ccy = ay + kyori3 * Math.Sin((bb - kaku * 1) / 180 * Math.PI)
+            ddx = bx + kyori3 * Math.Cos((180 + bb + kaku * 1) / 180 * Math.PI)
+            ddy = by + kyori3 * Math.Sin((180 + bb + kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori4 * Math.Cos((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            eey = by + kyori4 * Math.Sin((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ffx = bx + kyori5 * Math.Cos((180 + bb + kaku * 1.3) / 180 * Math.PI)
+            ffy = by + kyori5 * Math.Sin((180 + bb + kaku * 1.3) / 180 * Math.PI)
 
 
-            Dim x1sita As Integer = ax + tti3 * Math.Cos((dointen - ka2 * 1) / 180 * Math.PI)
-            Dim y1sita As Integer = ay + tti3 * Math.Sin((dointen - ka2 * 1) / 180 * Math.PI)
+            Dim ggx As Integer = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            Dim ggy As Integer = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
 
-            Dim x2sita As Integer = bx + tti3 * Math.Cos((180 + dointen + ka2 * 1) / 180 * Math.PI)
-            Dim y2sita As Integer = by + tti3 * Math.Sin((180 + dointen + ka2 * 1) / 180 * Math.PI)
+            Dim hhx As Integer = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            Dim hhy As Integer = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
 
 
-            xwasi = (x1sita + x2sita) / 2
-            yyasi = (y1sita + y2sita) / 2
+            hx = (ggx + hhx) / 2
+            hy = (ggy + hhy) / 2
 
         End If
 
 
         If bai > 0 Then
-            Dim hh2 As String = Math.Round(rentyoku / bai).ToString
-            hh = ""
-            If sen = True Then hh = "cm"
-            hh2 = hh2 & hh
+            Dim stm As String = Math.Round(kyori / bai).ToString
+            sty = ""
+            If sen = True Then sty = "cm"
+            stm = stm & sty
             ' Half-width estimate at 15 px per character. Example: "5cm" gives 3 / 2 × 15 = 22.5,
             ' which converts to the even 22.
-            Dim ww As Integer = hh2.Length / 2 * 15
-            If hh2 >= "a" And hh2 < "{" Then
-                g.DrawString(hh2, fntcc, Brushes.Black, xwasi - ww, yyasi - 20)
+            Dim mo2 As Integer = stm.Length / 2 * 15
+            If stm >= "a" And stm < "{" Then
+                g.DrawString(stm, fntcc, Brushes.Black, hx - mo2, hy - 20)
             Else
-                g.DrawString(hh2, fnt1, Brushes.Black, xwasi - ww, yyasi - 12)
+                g.DrawString(stm, fnt1, Brushes.Black, hx - mo2, hy - 12)
             End If
 
         Else
-            Dim hh2 As String = sh
-            hh = ""
-            If sen = True Then hh = "cm"
-            hh2 = hh2 & hh
-            Dim ww As Integer = hh2.Length / 2 * 15
-            If hh2 >= "a" And hh2 < "{" Then
+            Dim stm As String = sh
+            sty = ""
+            If sen = True Then sty = "cm"
+            stm = stm & sty
+            Dim mo2 As Integer = stm.Length / 2 * 15
+            If stm >= "a" And stm < "{" Then
 
-                g.DrawString(hh2, fntcc, Brushes.Black, xwasi - ww, yyasi - 20)
+                g.DrawString(stm, fntcc, Brushes.Black, hx - mo2, hy - 20)
             Else
-                g.DrawString(hh2, fnt1, Brushes.Black, xwasi - ww, yyasi - 12)
+                g.DrawString(stm, fnt1, Brushes.Black, hx - mo2, hy - 12)
             End If
 
         End If
 
         Dim c1 As New Point(ax, ay)
-        Dim c2 As New Point(c1x, c1y)
-        Dim c3 As New Point(c2x, c2y)
-        Dim c4 As New Point(c3x, c3y)
-        Dim c5 As New Point(dc1x, dc1y)
-        Dim c6 As New Point(dc2x, dc2y)
-        Dim c7 As New Point(dc3x, dc3y)
+        Dim c2 As New Point(aax, aay)
+        Dim c3 As New Point(bbx, bby)
+        Dim c4 As New Point(ccx, ccy)
+        Dim c5 As New Point(ddx, ddy)
+        Dim c6 As New Point(eex, eey)
+        Dim c7 As New Point(ffx, ffy)
         Dim c8 As New Point(bx, by)
         Dim array As Point() = {c1, c2, c3, c4, c5, c6, c7, c8}
         ' Tension 0.2 keeps the spline close to straight runs between the eight points.

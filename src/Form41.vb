@@ -562,101 +562,101 @@ Public Class Form41
     ''' </summary>
     Public Sub senho3(ax As Integer, ay As Integer, bx As Integer, by As Integer, bai As Integer,
                       syurui As Integer, sh As String, sen As Boolean)
-        Dim kaku As Single '直線ABと直線x軸の角度を求める
-        Dim kaku1 As Single
+        Dim bb As Single '直線ABと直線x軸の角度を求める
+        Dim kaku As Single
         Dim kaku2 As Single
-        Dim hst, st, st2 As String
-        kaku = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
-        Dim nbun As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim nbun1 As Integer = nbun / 7
-        Dim nbun2 As Integer = nbun * 2 / 7
-        Dim nbun3 As Integer = nbun * 3 / 7
-        kaku1 = Math.Abs(Math.Atan2(80, nbun) * 180 / Math.PI)
-        kaku2 = Math.Abs(Math.Atan2(110, nbun) * 180 / Math.PI)
-        Dim ax11, ax12, ax13, bx11, bx12, bx13 As Integer
-        Dim ax21, ax22, ax23, bx21, bx22, bx23 As Integer
-        Dim mx, my, mbx, mby As Integer
+        Dim sty, stm, st2 As String
+        bb = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        Dim kyori As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
+        kaku = Math.Abs(Math.Atan2(80, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(110, kyori) * 180 / Math.PI)
+        Dim aax, bbx, ccx, ddx, eex, ffx As Integer
+        Dim aay, bby, ccy, ddy, eey, ffy As Integer
+        Dim ggx, ggy, hhx, hhy As Integer
         If syurui = 1 Then
-            ax11 = ax + nbun1 * Math.Cos((kaku + kaku1 * 1.3) / 180 * Math.PI)
-            ax21 = ay + nbun1 * Math.Sin((kaku + kaku1 * 1.3) / 180 * Math.PI)
-            ax12 = ax + nbun2 * Math.Cos((kaku + kaku1 * 1.2) / 180 * Math.PI)
-            ax22 = ay + nbun2 * Math.Sin((kaku + kaku1 * 1.2) / 180 * Math.PI)
-            ax13 = ax + nbun3 * Math.Cos((kaku + kaku1 * 1) / 180 * Math.PI)
-            ax23 = ay + nbun3 * Math.Sin((kaku + kaku1 * 1) / 180 * Math.PI)
-            bx11 = bx + nbun3 * Math.Cos((180 + kaku - kaku1 * 1) / 180 * Math.PI)
-            bx21 = by + nbun3 * Math.Sin((180 + kaku - kaku1 * 1) / 180 * Math.PI)
-            bx12 = bx + nbun2 * Math.Cos((180 + kaku - kaku1 * 1.2) / 180 * Math.PI)
-            bx22 = by + nbun2 * Math.Sin((180 + kaku - kaku1 * 1.2) / 180 * Math.PI)
-            bx13 = bx + nbun1 * Math.Cos((180 + kaku - kaku1 * 1.3) / 180 * Math.PI)
-            bx23 = by + nbun1 * Math.Sin((180 + kaku - kaku1 * 1.3) / 180 * Math.PI)
-            mx = ax + nbun3 * Math.Cos((kaku + kaku2 * 1) / 180 * Math.PI)
-            my = ay + nbun3 * Math.Sin((kaku + kaku2 * 1) / 180 * Math.PI)
-            mbx = bx + nbun3 * Math.Cos((180 + kaku - kaku2 * 1) / 180 * Math.PI)
-            mby = by + nbun3 * Math.Sin((180 + kaku - kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb + kaku * 1.3) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb + kaku * 1.3) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb + kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb + kaku * 1.2) / 180 * Math.PI)
+            ccx = ax + kyori3 * Math.Cos((bb + kaku * 1) / 180 * Math.PI)
+            ccy = ay + kyori3 * Math.Sin((bb + kaku * 1) / 180 * Math.PI)
+            ddx = bx + kyori3 * Math.Cos((180 + bb - kaku * 1) / 180 * Math.PI)
+            ddy = by + kyori3 * Math.Sin((180 + bb - kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori4 * Math.Cos((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            eey = by + kyori4 * Math.Sin((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ffx = bx + kyori5 * Math.Cos((180 + bb - kaku * 1.3) / 180 * Math.PI)
+            ffy = by + kyori5 * Math.Sin((180 + bb - kaku * 1.3) / 180 * Math.PI)
+            ggx = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            ggy = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            hhx = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            hhy = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
 
         Else
-            ax11 = ax + nbun1 * Math.Cos((kaku - kaku1 * 1.3) / 180 * Math.PI)
-            ax21 = ay + nbun1 * Math.Sin((kaku - kaku1 * 1.3) / 180 * Math.PI)
-            ax12 = ax + nbun2 * Math.Cos((kaku - kaku1 * 1.2) / 180 * Math.PI)
-            ax22 = ay + nbun2 * Math.Sin((kaku - kaku1 * 1.2) / 180 * Math.PI)
-            ax13 = ax + nbun3 * Math.Cos((kaku - kaku1 * 1) / 180 * Math.PI)
-            ax23 = ay + nbun3 * Math.Sin((kaku - kaku1 * 1) / 180 * Math.PI)
-            bx11 = bx + nbun3 * Math.Cos((180 + kaku + kaku1 * 1) / 180 * Math.PI)
-            bx21 = by + nbun3 * Math.Sin((180 + kaku + kaku1 * 1) / 180 * Math.PI)
-            bx12 = bx + nbun2 * Math.Cos((180 + kaku + kaku1 * 1.2) / 180 * Math.PI)
-            bx22 = by + nbun2 * Math.Sin((180 + kaku + kaku1 * 1.2) / 180 * Math.PI)
-            bx13 = bx + nbun1 * Math.Cos((180 + kaku + kaku1 * 1.3) / 180 * Math.PI)
-            bx23 = by + nbun1 * Math.Sin((180 + kaku + kaku1 * 1.3) / 180 * Math.PI)
-            mx = ax + nbun3 * Math.Cos((kaku - kaku2 * 1) / 180 * Math.PI)
-            my = ay + nbun3 * Math.Sin((kaku - kaku2 * 1) / 180 * Math.PI)
-            mbx = bx + nbun3 * Math.Cos((180 + kaku + kaku2 * 1) / 180 * Math.PI)
-            mby = by + nbun3 * Math.Sin((180 + kaku + kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb - kaku * 1.3) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb - kaku * 1.3) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb - kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb - kaku * 1.2) / 180 * Math.PI)
+            ccx = ax + kyori3 * Math.Cos((bb - kaku * 1) / 180 * Math.PI)
+            ccy = ay + kyori3 * Math.Sin((bb - kaku * 1) / 180 * Math.PI)
+            ddx = bx + kyori3 * Math.Cos((180 + bb + kaku * 1) / 180 * Math.PI)
+            ddy = by + kyori3 * Math.Sin((180 + bb + kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori4 * Math.Cos((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            eey = by + kyori4 * Math.Sin((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ffx = bx + kyori5 * Math.Cos((180 + bb + kaku * 1.3) / 180 * Math.PI)
+            ffy = by + kyori5 * Math.Sin((180 + bb + kaku * 1.3) / 180 * Math.PI)
+            ggx = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            ggy = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            hhx = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            hhy = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
 
         End If
         ' The label anchor is the midpoint of the two points at 3/7 of the length on the wider
         ' angle.
-        Dim cx1 As Integer = (mx + mbx) / 2
-        Dim cy1 As Integer = (my + mby) / 2
-        hst = ""
+        Dim hx As Integer = (ggx + hhx) / 2
+        Dim hy As Integer = (ggy + hhy) / 2
+        sty = ""
 
         If bai <= 0 Then
-            st = sh
-            If sen Then hst = "cm"
-            st += hst
-            Dim sax As Integer = (st.Length / 2) * 15
+            stm = sh
+            If sen Then sty = "cm"
+            stm += sty
+            Dim mo2 As Integer = (stm.Length / 2) * 15
 
 
             ' "{" is the character after "z", so this test catches strings starting with a
             ' lower-case letter; they use the italic font. The label is centred on half its
             ' character count times 15 px.
-            If st >= "a" And st < "{" Then
-                g.DrawString(st, fntcc, Brushes.Black, cx1 - sax, cy1 - 20)
+            If stm >= "a" And stm < "{" Then
+                g.DrawString(stm, fntcc, Brushes.Black, hx - mo2, hy - 20)
             Else
-                g.DrawString(st, fnt1, Brushes.Black, cx1 - sax, cy1 - 12)
+                g.DrawString(stm, fnt1, Brushes.Black, hx - mo2, hy - 12)
 
             End If
         Else
-            st = Math.Round(nbun / bai).ToString
-            If sen Then hst = "cm"
-            st += hst
-            Dim sax As Integer = (st.Length / 2) * 15
+            stm = Math.Round(kyori / bai).ToString
+            If sen Then sty = "cm"
+            stm += sty
+            Dim mo2 As Integer = (stm.Length / 2) * 15
 
 
-            If st >= "a" And st < "{" Then
-                g.DrawString(st, fntcc, Brushes.Black, cx1 - sax, cy1 - 20)
+            If stm >= "a" And stm < "{" Then
+                g.DrawString(stm, fntcc, Brushes.Black, hx - mo2, hy - 20)
             Else
-                g.DrawString(st, fnt1, Brushes.Black, cx1 - sax, cy1 - 12)
+                g.DrawString(stm, fnt1, Brushes.Black, hx - mo2, hy - 12)
 
             End If
         End If
 
         Dim p1 As New Point(ax, ay)
-        Dim p2 As New Point(ax11, ax21)
-        Dim p3 As New Point(ax12, ax22)
-        Dim p4 As New Point(ax13, ax23)
-        Dim p5 As New Point(bx11, bx21)
-        Dim p6 As New Point(bx12, bx22)
-        Dim p7 As New Point(bx13, bx23)
+        Dim p2 As New Point(aax, aay)
+        Dim p3 As New Point(bbx, bby)
+        Dim p4 As New Point(ccx, ccy)
+        Dim p5 As New Point(ddx, ddy)
+        Dim p6 As New Point(eex, eey)
+        Dim p7 As New Point(ffx, ffy)
         Dim p8 As New Point(bx, by)
 
         Dim pnts() As Point = {p1, p2, p3, p4, p5, p6, p7, p8}

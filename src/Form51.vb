@@ -554,93 +554,93 @@ Public Class Form51
     ''' rounded; otherwise it is sh.
     ''' </summary>
     Sub senho3(ax As Integer, ay As Integer, bx As Integer, by As Integer, bai As Integer, syurui As Integer, sh As String, sen As Boolean)
-        Dim kaku As Single = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
-        Dim kaku1 As Single
+        Dim bb As Single = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        Dim kaku As Single
         Dim kaku2 As Single
-        Dim sen1 As String
-        Dim st As String
-        Dim d1 As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim d3 As Integer = d1 / 7
-        Dim d2 As Integer = d1 * 2 / 7
-        Dim d4 As Integer = d1 * 3 / 7
-        kaku1 = Math.Abs(Math.Atan2(80, d1) * 180 / Math.PI)
-        kaku2 = Math.Abs(Math.Atan2(110, d1) * 180 / Math.PI)
-        Dim ax1, ay1, ax2, ay2, ax3, ay3, bx1, by1, bx2, by2, bx3, by3 As Integer
-        Dim cx2, cy2, cx3, cy3 As Integer
+        Dim sty As String
+        Dim stm As String
+        Dim kyori As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
+        kaku = Math.Abs(Math.Atan2(80, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(110, kyori) * 180 / Math.PI)
+        Dim aax, aay, bbx, bby, ccx, ccy, ddx, ddy, eex, eey, ffx, ffy As Integer
+        Dim ggx, ggy, hhx, hhy As Integer
         If syurui = 1 Then
-            ax1 = ax + d3 * Math.Cos((kaku + kaku1 * 1.3) / 180 * Math.PI)
-            ay1 = ay + d3 * Math.Sin((kaku + kaku1 * 1.3) / 180 * Math.PI)
-            ax2 = ax + d2 * Math.Cos((kaku + kaku1 * 1.2) / 180 * Math.PI)
-            ay2 = ay + d2 * Math.Sin((kaku + kaku1 * 1.2) / 180 * Math.PI)
-            ax3 = ax + d4 * Math.Cos((kaku + kaku1 * 1) / 180 * Math.PI)
-            ay3 = ay + d4 * Math.Sin((kaku + kaku1 * 1) / 180 * Math.PI)
-            bx1 = bx + d4 * Math.Cos((180 + kaku - kaku1 * 1) / 180 * Math.PI)
-            by1 = by + d4 * Math.Sin((180 + kaku - kaku1 * 1) / 180 * Math.PI)
-            bx2 = bx + d2 * Math.Cos((180 + kaku - kaku1 * 1.2) / 180 * Math.PI)
-            by2 = by + d2 * Math.Sin((180 + kaku - kaku1 * 1.2) / 180 * Math.PI)
-            bx3 = bx + d3 * Math.Cos((180 + kaku - kaku1 * 1.3) / 180 * Math.PI)
-            by3 = by + d3 * Math.Sin((180 + kaku - kaku1 * 1.3) / 180 * Math.PI)
-            cx2 = ax + d4 * Math.Cos((kaku + kaku2 * 1) / 180 * Math.PI)
-            cy2 = ay + d4 * Math.Sin((kaku + kaku2 * 1) / 180 * Math.PI)
-            cx3 = bx + d4 * Math.Cos((180 + kaku - kaku2 * 1) / 180 * Math.PI)
-            cy3 = by + d4 * Math.Sin((180 + kaku - kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb + kaku * 1.3) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb + kaku * 1.3) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb + kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb + kaku * 1.2) / 180 * Math.PI)
+            ccx = ax + kyori3 * Math.Cos((bb + kaku * 1) / 180 * Math.PI)
+            ccy = ay + kyori3 * Math.Sin((bb + kaku * 1) / 180 * Math.PI)
+            ddx = bx + kyori3 * Math.Cos((180 + bb - kaku * 1) / 180 * Math.PI)
+            ddy = by + kyori3 * Math.Sin((180 + bb - kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori4 * Math.Cos((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            eey = by + kyori4 * Math.Sin((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ffx = bx + kyori5 * Math.Cos((180 + bb - kaku * 1.3) / 180 * Math.PI)
+            ffy = by + kyori5 * Math.Sin((180 + bb - kaku * 1.3) / 180 * Math.PI)
+            ggx = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            ggy = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            hhx = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            hhy = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
         Else
-            ax1 = ax + d3 * Math.Cos((kaku - kaku1 * 1.3) / 180 * Math.PI)
-            ay1 = ay + d3 * Math.Sin((kaku - kaku1 * 1.3) / 180 * Math.PI)
-            ax2 = ax + d2 * Math.Cos((kaku - kaku1 * 1.2) / 180 * Math.PI)
-            ay2 = ay + d2 * Math.Sin((kaku - kaku1 * 1.2) / 180 * Math.PI)
-            ax3 = ax + d4 * Math.Cos((kaku - kaku1 * 1) / 180 * Math.PI)
-            ay3 = ay + d4 * Math.Sin((kaku - kaku1 * 1) / 180 * Math.PI)
-            bx1 = bx + d4 * Math.Cos((180 + kaku + kaku1 * 1) / 180 * Math.PI)
-            by1 = by + d4 * Math.Sin((180 + kaku + kaku1 * 1) / 180 * Math.PI)
-            bx2 = bx + d2 * Math.Cos((180 + kaku + kaku1 * 1.2) / 180 * Math.PI)
-            by2 = by + d2 * Math.Sin((180 + kaku + kaku1 * 1.2) / 180 * Math.PI)
-            bx3 = bx + d3 * Math.Cos((180 + kaku + kaku1 * 1.3) / 180 * Math.PI)
-            by3 = by + d3 * Math.Sin((180 + kaku + kaku1 * 1.3) / 180 * Math.PI)
-            cx2 = ax + d4 * Math.Cos((kaku - kaku2 * 1) / 180 * Math.PI)
-            cy2 = ay + d4 * Math.Sin((kaku - kaku2 * 1) / 180 * Math.PI)
-            cx3 = bx + d4 * Math.Cos((180 + kaku + kaku2 * 1) / 180 * Math.PI)
-            cy3 = by + d4 * Math.Sin((180 + kaku + kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb - kaku * 1.3) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb - kaku * 1.3) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb - kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb - kaku * 1.2) / 180 * Math.PI)
+            ccx = ax + kyori3 * Math.Cos((bb - kaku * 1) / 180 * Math.PI)
+            ccy = ay + kyori3 * Math.Sin((bb - kaku * 1) / 180 * Math.PI)
+            ddx = bx + kyori3 * Math.Cos((180 + bb + kaku * 1) / 180 * Math.PI)
+            ddy = by + kyori3 * Math.Sin((180 + bb + kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori4 * Math.Cos((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            eey = by + kyori4 * Math.Sin((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ffx = bx + kyori5 * Math.Cos((180 + bb + kaku * 1.3) / 180 * Math.PI)
+            ffy = by + kyori5 * Math.Sin((180 + bb + kaku * 1.3) / 180 * Math.PI)
+            ggx = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            ggy = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            hhx = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            hhy = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
         End If
         Dim hx, hy As Integer
-        hx = (cx2 + cx3) / 2
-        hy = (cy2 + cy3) / 2
-        sen1 = ""
+        hx = (ggx + hhx) / 2
+        hy = (ggy + hhy) / 2
+        sty = ""
         If bai > 0 Then
-            st = Math.Round(d1 / bai).ToString
+            stm = Math.Round(kyori / bai).ToString
             If sen Then
-                sen1 = "cm"
+                sty = "cm"
             End If
-            st = st + sen1
-            Dim dd As Integer = st.Length / 2 * 15
-            ' dd centres the label assuming 15 px per character, so "12cm" starts 30 px left of
+            stm = stm + sty
+            Dim mo2 As Integer = stm.Length / 2 * 15
+            ' mo2 centres the label assuming 15 px per character, so "12cm" starts 30 px left of
             ' the anchor.
-            If st >= "a" And st < "{" Then
-                g.DrawString(st, fntcc, Brushes.Black, hx - dd, hy - 20)
+            If stm >= "a" And stm < "{" Then
+                g.DrawString(stm, fntcc, Brushes.Black, hx - mo2, hy - 20)
             Else
-                g.DrawString(st, fnt1, Brushes.Black, hx - dd, hy - 12)
+                g.DrawString(stm, fnt1, Brushes.Black, hx - mo2, hy - 12)
             End If
         Else
-            st = sh
+            stm = sh
             If sen Then
-                sen1 = "cm"
+                sty = "cm"
             End If
-            st = st + sen1
-            Dim dd As Integer = st.Length / 2 * 15
-            If st >= "a" And st < "{" Then
-                g.DrawString(st, fntcc, Brushes.Black, hx - dd, hy - 20)
+            stm = stm + sty
+            Dim mo2 As Integer = stm.Length / 2 * 15
+            If stm >= "a" And stm < "{" Then
+                g.DrawString(stm, fntcc, Brushes.Black, hx - mo2, hy - 20)
             Else
-                g.DrawString(st, fnt1, Brushes.Black, hx - dd, hy - 12)
+                g.DrawString(stm, fnt1, Brushes.Black, hx - mo2, hy - 12)
             End If
         End If
 
         Dim p0 As New Point(ax, ay)
-        Dim p1 As New Point(ax1, ay1)
-        Dim p2 As New Point(ax2, ay2)
-        Dim p3 As New Point(ax3, ay3)
-        Dim p4 As New Point(bx1, by1)
-        Dim p5 As New Point(bx2, by2)
-        Dim p6 As New Point(bx3, by3)
+        Dim p1 As New Point(aax, aay)
+        Dim p2 As New Point(bbx, bby)
+        Dim p3 As New Point(ccx, ccy)
+        Dim p4 As New Point(ddx, ddy)
+        Dim p5 As New Point(eex, eey)
+        Dim p6 As New Point(ffx, ffy)
         Dim p7 As New Point(bx, by)
         Dim cvs1() As Point = {p0, p1, p2, p3, p4, p5, p6, p7}
         g.DrawCurve(pen1b, cvs1, 0.2)

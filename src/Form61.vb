@@ -586,100 +586,97 @@ Public Class Form61
     Public Sub senho3(ax As Integer, ay As Integer, bx As Integer, by As Integer, bai As Integer, syurui As Integer, sh As String, sen As Boolean)
         '点Ａより点Ｂの方が右上に位置している場合　syurui=1
         '点Ｂより点Ａの方が右上に位置している場合 　syurui=2
-        Dim bk As Single
-        Dim ssk1, ssk2 As Single
-        Dim h, m As String
-        Dim bx1, kx1, ky1, kx2, ky2 As Integer
-        Dim tx1, ty1, tx2, tx3, ty3, tx4 As Integer
-        Dim nay As Integer
-        Dim nbx, nby As Integer
-        Dim nhx, nhy As Integer
-        Dim lx, ly As Integer
-        Dim gas As Integer
+        Dim bb As Single
+        Dim kaku, kaku2 As Single
+        Dim sty, stm As String
+        Dim aax, bbx, ccx, ddx, eex, ffx, ggx, hhx, hx As Integer
+        Dim aay, bby, ccy, ddy, eey, ffy, ggy, hhy, hy As Integer
+        Dim mo2 As Integer
         ' The curve passes through points at 1/7, 2/7 and 3/7 of the length from each end, each
         ' turned off the line by an angle that shrinks toward the middle.
-        Dim hr As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim hrr As Integer = hr / 7
-        Dim hrr1 As Integer = hr * 2 / 7
-        Dim hrr2 As Integer = hr * 3 / 7
-        bk = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
-        ' ssk1 and ssk2 are the angles whose tangents are 80/hr and 110/hr; for hr = 280 they are
-        ' about 15.9° and 21.4°. Because ssk2 is larger, the label point sits outside the curve.
-        ssk1 = Math.Abs(Math.Atan2(80, hr) * 180 / Math.PI)
-        ssk2 = Math.Abs(Math.Atan2(110, hr) * 180 / Math.PI)
+        Dim kyori As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
+        bb = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        ' kaku and kaku2 are the angles whose tangents are 80/kyori and 110/kyori; for kyori = 280
+        ' they are about 15.9° and 21.4°. Because kaku2 is larger, the label point sits outside the
+        ' curve.
+        kaku = Math.Abs(Math.Atan2(80, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(110, kyori) * 180 / Math.PI)
 
         If syurui = 1 Then
-            tx1 = ax + hrr * Math.Cos((bk + ssk1 * 1.3) / 180 * Math.PI)
-            nay = ay + hrr * Math.Sin((bk + ssk1 * 1.3) / 180 * Math.PI)
-            kx1 = ax + hrr1 * Math.Cos((bk + ssk1 * 1.2) / 180 * Math.PI)
-            ky1 = ay + hrr1 * Math.Sin((bk + ssk1 * 1.2) / 180 * Math.PI)
-            tx2 = ax + hrr2 * Math.Cos((bk + ssk1 * 1) / 180 * Math.PI)
-            nby = ay + hrr2 * Math.Sin((bk + ssk1 * 1) / 180 * Math.PI)
-            nbx = bx + hrr2 * Math.Cos((180 + bk - ssk1 * 1) / 180 * Math.PI)
-            bx1 = by + hrr2 * Math.Sin((180 + bk - ssk1 * 1) / 180 * Math.PI)
-            kx2 = bx + hrr1 * Math.Cos((180 + bk - ssk1 * 1.2) / 180 * Math.PI)
-            ky2 = by + hrr1 * Math.Sin((180 + bk - ssk1 * 1.2) / 180 * Math.PI)
-            tx3 = bx + hrr * Math.Cos((180 + bk - ssk1 * 1.3) / 180 * Math.PI)
-            ty1 = by + hrr * Math.Sin((180 + bk - ssk1 * 1.3) / 180 * Math.PI)
-            tx4 = ax + hrr2 * Math.Cos((bk + ssk2 * 1) / 180 * Math.PI)
-            nhy = ay + hrr2 * Math.Sin((bk + ssk2 * 1) / 180 * Math.PI)
-            nhx = bx + hrr2 * Math.Cos((180 + bk - ssk2 * 1) / 180 * Math.PI)
-            ty3 = by + hrr2 * Math.Sin((180 + bk - ssk2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb + kaku * 1.3) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb + kaku * 1.3) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb + kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb + kaku * 1.2) / 180 * Math.PI)
+            ccx = ax + kyori3 * Math.Cos((bb + kaku * 1) / 180 * Math.PI)
+            ccy = ay + kyori3 * Math.Sin((bb + kaku * 1) / 180 * Math.PI)
+            ddx = bx + kyori3 * Math.Cos((180 + bb - kaku * 1) / 180 * Math.PI)
+            ddy = by + kyori3 * Math.Sin((180 + bb - kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori4 * Math.Cos((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            eey = by + kyori4 * Math.Sin((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ffx = bx + kyori5 * Math.Cos((180 + bb - kaku * 1.3) / 180 * Math.PI)
+            ffy = by + kyori5 * Math.Sin((180 + bb - kaku * 1.3) / 180 * Math.PI)
+            ggx = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            ggy = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            hhx = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            hhy = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
         Else
-            tx1 = ax + hrr * Math.Cos((bk - ssk1 * 1.3) / 180 * Math.PI)
-            nay = ay + hrr * Math.Sin((bk - ssk1 * 1.3) / 180 * Math.PI)
-            kx1 = ax + hrr1 * Math.Cos((bk - ssk1 * 1.2) / 180 * Math.PI)
-            ky1 = ay + hrr1 * Math.Sin((bk - ssk1 * 1.2) / 180 * Math.PI)
-            tx2 = ax + hrr2 * Math.Cos((bk - ssk1 * 1) / 180 * Math.PI)
-            nby = ay + hrr2 * Math.Sin((bk - ssk1 * 1) / 180 * Math.PI)
-            nbx = bx + hrr2 * Math.Cos((180 + bk + ssk1 * 1) / 180 * Math.PI)
-            bx1 = by + hrr2 * Math.Sin((180 + bk + ssk1 * 1) / 180 * Math.PI)
-            kx2 = bx + hrr1 * Math.Cos((180 + bk + ssk1 * 1.2) / 180 * Math.PI)
-            ky2 = by + hrr1 * Math.Sin((180 + bk + ssk1 * 1.2) / 180 * Math.PI)
-            tx3 = bx + hrr * Math.Cos((180 + bk + ssk1 * 1.3) / 180 * Math.PI)
-            ty1 = by + hrr * Math.Sin((180 + bk + ssk1 * 1.3) / 180 * Math.PI)
-            tx4 = ax + hrr2 * Math.Cos((bk - ssk2 * 1) / 180 * Math.PI)
-            nhy = ay + hrr2 * Math.Sin((bk - ssk2 * 1) / 180 * Math.PI)
-            nhx = bx + hrr2 * Math.Cos((180 + bk + ssk2 * 1) / 180 * Math.PI)
-            ty3 = by + hrr2 * Math.Sin((180 + bk + ssk2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb - kaku * 1.3) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb - kaku * 1.3) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb - kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb - kaku * 1.2) / 180 * Math.PI)
+            ccx = ax + kyori3 * Math.Cos((bb - kaku * 1) / 180 * Math.PI)
+            ccy = ay + kyori3 * Math.Sin((bb - kaku * 1) / 180 * Math.PI)
+            ddx = bx + kyori3 * Math.Cos((180 + bb + kaku * 1) / 180 * Math.PI)
+            ddy = by + kyori3 * Math.Sin((180 + bb + kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori4 * Math.Cos((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            eey = by + kyori4 * Math.Sin((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ffx = bx + kyori5 * Math.Cos((180 + bb + kaku * 1.3) / 180 * Math.PI)
+            ffy = by + kyori5 * Math.Sin((180 + bb + kaku * 1.3) / 180 * Math.PI)
+            ggx = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            ggy = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            hhx = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            hhy = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
         End If
-        ' The label point is the midpoint of the two points turned by ssk2 at 3/7 of the length
+        ' The label point is the midpoint of the two points turned by kaku2 at 3/7 of the length
         ' from each end.
-        lx = (tx4 + nhx) / 2
-        ly = (nhy + ty3) / 2
+        hx = (ggx + hhx) / 2
+        hy = (ggy + hhy) / 2
 
-        h = ""
+        sty = ""
         If bai <= 0 Then
-            m = sh
-            If sen = True Then h = "cm"
-            m &= h
-            gas = m.Length / 2 * 15
+            stm = sh
+            If sen = True Then sty = "cm"
+            stm &= sty
+            mo2 = stm.Length / 2 * 15
             ' Labels starting with a lowercase letter ("{" follows "z") use the italic variable
             ' font and sit 8 px higher.
-            If m >= "a" And m < "{" Then
-                g.DrawString(m, fntcc, Brushes.Black, lx - gas, ly - 20)
+            If stm >= "a" And stm < "{" Then
+                g.DrawString(stm, fntcc, Brushes.Black, hx - mo2, hy - 20)
             Else
-                g.DrawString(m, fnt1, Brushes.Black, lx - gas, ly - 12)
+                g.DrawString(stm, fnt1, Brushes.Black, hx - mo2, hy - 12)
             End If
         Else
-            m = Math.Round(hr / bai).ToString
-            If sen = True Then h = "cm"
-            m &= h
-            gas = m.Length / 2 * 15
-            If m >= "a" And m < "{" Then
-                g.DrawString(m, fntcc, Brushes.Black, lx - gas, ly - 20)
+            stm = Math.Round(kyori / bai).ToString
+            If sen = True Then sty = "cm"
+            stm &= sty
+            mo2 = stm.Length / 2 * 15
+            If stm >= "a" And stm < "{" Then
+                g.DrawString(stm, fntcc, Brushes.Black, hx - mo2, hy - 20)
             Else
-                g.DrawString(m, fnt1, Brushes.Black, lx - gas, ly - 12)
+                g.DrawString(stm, fnt1, Brushes.Black, hx - mo2, hy - 12)
             End If
         End If
 
         Dim pointA As New Point(ax, ay) ' 1点目
-        Dim pointB As New Point(tx1, nay) ' 2点目
-        Dim pointC As New Point(kx1, ky1) ' 3点目
-        Dim pointD As New Point(tx2, nby) ' 4点目
-        Dim pointE As New Point(nbx, bx1) ' 5点目
-        Dim pointF As New Point(kx2, ky2) ' 6点目
-        Dim pointG As New Point(tx3, ty1) ' 7点目
+        Dim pointB As New Point(aax, aay) ' 2点目
+        Dim pointC As New Point(bbx, bby) ' 3点目
+        Dim pointD As New Point(ccx, ccy) ' 4点目
+        Dim pointE As New Point(ddx, ddy) ' 5点目
+        Dim pointF As New Point(eex, eey) ' 6点目
+        Dim pointG As New Point(ffx, ffy) ' 7点目
         Dim pointH As New Point(bx, by) ' 8点目
         Dim points() As Point = New Point() {pointA, pointB, pointC, pointD, pointE, pointF, pointG, pointH} ' 描画する点
         ' A tension of 0.2 keeps the cardinal spline close to the eight points.
