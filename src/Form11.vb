@@ -615,15 +615,8 @@ Public Class Form11
                 g.DrawString(stm, fnt1, Brushes.Black, hx - mo2, hy - 12)
             End If
         End If
-        Dim _point1 As New Point(ax, ay)
-        Dim _point2 As New Point(aax, aay)
-        Dim _point3 As New Point(bbx, bby)
-        Dim _point4 As New Point(ccx, ccy)
-        Dim _point5 As New Point(ddx, ddy)
-        Dim _point6 As New Point(eex, eey)
-        Dim _point7 As New Point(ffx, ffy)
-        Dim _point8 As New Point(bx, by)
-        Dim pt As Point() = {_point1, _point2, _point3, _point4, _point5, _point6, _point7, _point8}
+        Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ccx, ccy),
+                             New Point(ddx, ddy), New Point(eex, eey), New Point(ffx, ffy), New Point(bx, by)}
         g.DrawCurve(pen1b, pt, 0.2)
     End Sub
     ''' <summary>
@@ -904,15 +897,8 @@ Public Class Form11
                 Senatai = Math.Round(kyori)
         End Select
         If write = True Then
-            Dim _point1 As New Point(ax, ay)
-            Dim _point2 As New Point(aax, aay)
-            Dim _point3 As New Point(bbx, bby)
-            Dim _point4 As New Point(ddx, ddy)
-            Dim _point5 As New Point(eex, eey)
-            Dim _point6 As New Point(ffx, ffy)
-            Dim _point7 As New Point(ggx, ggy)
-            Dim _point8 As New Point(bx, by)
-            Dim pt As Point() = {_point1, _point2, _point3, _point4, _point5, _point6, _point7, _point8}
+            Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ddx, ddy),
+                                 New Point(eex, eey), New Point(ffx, ffy), New Point(ggx, ggy), New Point(bx, by)}
             g.DrawCurve(npen, pt, 0.2)
         End If
     End Function
@@ -1174,15 +1160,8 @@ Public Class Form11
                 Senatailong = Math.Round(kyori)
         End Select
         If write = True Then
-            Dim _point1 As New Point(ax, ay)
-            Dim _point2 As New Point(aax, aay)
-            Dim _point3 As New Point(bbx, bby)
-            Dim _point4 As New Point(ddx, ddy)
-            Dim _point5 As New Point(eex, eey)
-            Dim _point6 As New Point(ffx, ffy)
-            Dim _point7 As New Point(ggx, ggy)
-            Dim _point8 As New Point(bx, by)
-            Dim pt As Point() = {_point1, _point2, _point3, _point4, _point5, _point6, _point7, _point8}
+            Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ddx, ddy),
+                                 New Point(eex, eey), New Point(ffx, ffy), New Point(ggx, ggy), New Point(bx, by)}
             g.DrawCurve(npen, pt, 0.2)
         End If
     End Function

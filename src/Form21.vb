@@ -714,17 +714,10 @@ Public Class Form21
 
         End If
 
-        Dim c1 As New Point(ax, ay)
-        Dim c2 As New Point(aax, aay)
-        Dim c3 As New Point(bbx, bby)
-        Dim c4 As New Point(ccx, ccy)
-        Dim c5 As New Point(ddx, ddy)
-        Dim c6 As New Point(eex, eey)
-        Dim c7 As New Point(ffx, ffy)
-        Dim c8 As New Point(bx, by)
-        Dim array As Point() = {c1, c2, c3, c4, c5, c6, c7, c8}
+        Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ccx, ccy),
+                             New Point(ddx, ddy), New Point(eex, eey), New Point(ffx, ffy), New Point(bx, by)}
         ' Tension 0.2 keeps the spline close to straight runs between the eight points.
-        g.DrawCurve(pen1b, array, 0.2F)
+        g.DrawCurve(pen1b, pt, 0.2F)
 
     End Sub
     ''' <summary>
@@ -1028,16 +1021,9 @@ Public Class Form21
         End Select
 
         If write = True Then
-            Dim c1 As New Point(ax, ay)
-            Dim c2 As New Point(c1x, c1y)
-            Dim c3 As New Point(c2x, c2y)
-            Dim c4 As New Point(c3x, c3y)
-            Dim c5 As New Point(dc1x, dc1y)
-            Dim c6 As New Point(dc2x, dc2y)
-            Dim c7 As New Point(dc3x, dc3y)
-            Dim c8 As New Point(bx, by)
-            Dim array As Point() = {c1, c2, c3, c4, c5, c6, c7, c8}
-            g.DrawCurve(npen, array, 0.2F)
+            Dim pt As Point() = {New Point(ax, ay), New Point(c1x, c1y), New Point(c2x, c2y), New Point(c3x, c3y),
+                                 New Point(dc1x, dc1y), New Point(dc2x, dc2y), New Point(dc3x, dc3y), New Point(bx, by)}
+            g.DrawCurve(npen, pt, 0.2F)
         End If
     End Function
 
@@ -1315,16 +1301,9 @@ Public Class Form21
         End Select
 
         If write = True Then
-            Dim c1 As New Point(ax, ay)
-            Dim c2 As New Point(c1x, c1y)
-            Dim c3 As New Point(c2x, c2y)
-            Dim c4 As New Point(c3x, c3y)
-            Dim c5 As New Point(dc1x, dc1y)
-            Dim c6 As New Point(dc2x, dc2y)
-            Dim c7 As New Point(dc3x, dc3y)
-            Dim c8 As New Point(bx, by)
-            Dim array As Point() = {c1, c2, c3, c4, c5, c6, c7, c8}
-            g.DrawCurve(npen, array, 0.2F)
+            Dim pt As Point() = {New Point(ax, ay), New Point(c1x, c1y), New Point(c2x, c2y), New Point(c3x, c3y),
+                                 New Point(dc1x, dc1y), New Point(dc2x, dc2y), New Point(dc3x, dc3y), New Point(bx, by)}
+            g.DrawCurve(npen, pt, 0.2F)
         End If
     End Function
     ''' <summary>

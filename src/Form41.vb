@@ -650,18 +650,10 @@ Public Class Form41
             End If
         End If
 
-        Dim p1 As New Point(ax, ay)
-        Dim p2 As New Point(aax, aay)
-        Dim p3 As New Point(bbx, bby)
-        Dim p4 As New Point(ccx, ccy)
-        Dim p5 As New Point(ddx, ddy)
-        Dim p6 As New Point(eex, eey)
-        Dim p7 As New Point(ffx, ffy)
-        Dim p8 As New Point(bx, by)
+        Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ccx, ccy),
+                             New Point(ddx, ddy), New Point(eex, eey), New Point(ffx, ffy), New Point(bx, by)}
 
-        Dim pnts() As Point = {p1, p2, p3, p4, p5, p6, p7, p8}
-
-        g.DrawCurve(pen1b, pnts, 0.2F)
+        g.DrawCurve(pen1b, pt, 0.2F)
 
     End Sub
 
@@ -982,17 +974,9 @@ Public Class Form41
         End Select
         ' The curve is drawn after the label, and only when write is set.
         If write Then
-            Dim p1 As New Point(ax, ay)
-            Dim p2 As New Point(ax11, ax21)
-            Dim p3 As New Point(ax12, ax22)
-            Dim p4 As New Point(ax13, ax23)
-            Dim p5 As New Point(bx11, bx21)
-            Dim p6 As New Point(bx12, bx22)
-            Dim p7 As New Point(bx13, bx23)
-            Dim p8 As New Point(bx, by)
-
-            Dim pnts() As Point = {p1, p2, p3, p4, p5, p6, p7, p8}
-            g.DrawCurve(npen, pnts, 0.2F)
+            Dim pt As Point() = {New Point(ax, ay), New Point(ax11, ax21), New Point(ax12, ax22), New Point(ax13, ax23),
+                                 New Point(bx11, bx21), New Point(bx12, bx22), New Point(bx13, bx23), New Point(bx, by)}
+            g.DrawCurve(npen, pt, 0.2F)
         End If
     End Function
     ''' <summary>
@@ -1281,17 +1265,9 @@ Public Class Form41
                 Senatailong = Math.Round(nbun)
         End Select
         If write Then
-            Dim p1 As New Point(ax, ay)
-            Dim p2 As New Point(ax11, ax21)
-            Dim p3 As New Point(ax12, ax22)
-            Dim p4 As New Point(ax13, ax23)
-            Dim p5 As New Point(bx11, bx21)
-            Dim p6 As New Point(bx12, bx22)
-            Dim p7 As New Point(bx13, bx23)
-            Dim p8 As New Point(bx, by)
-
-            Dim pnts() As Point = {p1, p2, p3, p4, p5, p6, p7, p8}
-            g.DrawCurve(npen, pnts, 0.2F)
+            Dim pt As Point() = {New Point(ax, ay), New Point(ax11, ax21), New Point(ax12, ax22), New Point(ax13, ax23),
+                                 New Point(bx11, bx21), New Point(bx12, bx22), New Point(bx13, bx23), New Point(bx, by)}
+            g.DrawCurve(npen, pt, 0.2F)
         End If
     End Function
 

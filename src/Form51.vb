@@ -634,16 +634,9 @@ Public Class Form51
             End If
         End If
 
-        Dim p0 As New Point(ax, ay)
-        Dim p1 As New Point(aax, aay)
-        Dim p2 As New Point(bbx, bby)
-        Dim p3 As New Point(ccx, ccy)
-        Dim p4 As New Point(ddx, ddy)
-        Dim p5 As New Point(eex, eey)
-        Dim p6 As New Point(ffx, ffy)
-        Dim p7 As New Point(bx, by)
-        Dim cvs1() As Point = {p0, p1, p2, p3, p4, p5, p6, p7}
-        g.DrawCurve(pen1b, cvs1, 0.2)
+        Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ccx, ccy),
+                             New Point(ddx, ddy), New Point(eex, eey), New Point(ffx, ffy), New Point(bx, by)}
+        g.DrawCurve(pen1b, pt, 0.2)
 
     End Sub
 
@@ -927,16 +920,9 @@ Public Class Form51
         End Select
         ' The curve is drawn only when write is True.
         If write Then
-            Dim p0 As New Point(ax, ay)
-            Dim p1 As New Point(ax1, ay1)
-            Dim p2 As New Point(ax2, ay2)
-            Dim p3 As New Point(ax3, ay3)
-            Dim p4 As New Point(bx1, by1)
-            Dim p5 As New Point(bx2, by2)
-            Dim p6 As New Point(bx3, by3)
-            Dim p7 As New Point(bx, by)
-            Dim cvs1() As Point = {p0, p1, p2, p3, p4, p5, p6, p7}
-            g.DrawCurve(npen, cvs1, 0.2)
+            Dim pt As Point() = {New Point(ax, ay), New Point(ax1, ay1), New Point(ax2, ay2), New Point(ax3, ay3),
+                                 New Point(bx1, by1), New Point(bx2, by2), New Point(bx3, by3), New Point(bx, by)}
+            g.DrawCurve(npen, pt, 0.2)
         End If
     End Function
     ''' <summary>
@@ -1196,16 +1182,9 @@ Public Class Form51
                 Senatailong = Math.Round(seil)
         End Select
         If write Then
-            Dim p0 As New Point(ax, ay)
-            Dim p1 As New Point(ax1, ay1)
-            Dim p2 As New Point(ax2, ay2)
-            Dim p3 As New Point(ax3, ay3)
-            Dim p4 As New Point(bx1, by1)
-            Dim p5 As New Point(bx2, by2)
-            Dim p6 As New Point(bx3, by3)
-            Dim p7 As New Point(bx, by)
-            Dim cvs1() As Point = {p0, p1, p2, p3, p4, p5, p6, p7}
-            g.DrawCurve(npen, cvs1, 0.2)
+            Dim pt As Point() = {New Point(ax, ay), New Point(ax1, ay1), New Point(ax2, ay2), New Point(ax3, ay3),
+                                 New Point(bx1, by1), New Point(bx2, by2), New Point(bx3, by3), New Point(bx, by)}
+            g.DrawCurve(npen, pt, 0.2)
         End If
     End Function
     ''' <summary>

@@ -670,17 +670,10 @@ Public Class Form61
             End If
         End If
 
-        Dim pointA As New Point(ax, ay) ' 1点目
-        Dim pointB As New Point(aax, aay) ' 2点目
-        Dim pointC As New Point(bbx, bby) ' 3点目
-        Dim pointD As New Point(ccx, ccy) ' 4点目
-        Dim pointE As New Point(ddx, ddy) ' 5点目
-        Dim pointF As New Point(eex, eey) ' 6点目
-        Dim pointG As New Point(ffx, ffy) ' 7点目
-        Dim pointH As New Point(bx, by) ' 8点目
-        Dim points() As Point = New Point() {pointA, pointB, pointC, pointD, pointE, pointF, pointG, pointH} ' 描画する点
+        Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ccx, ccy),
+                             New Point(ddx, ddy), New Point(eex, eey), New Point(ffx, ffy), New Point(bx, by)}
         ' A tension of 0.2 keeps the cardinal spline close to the eight points.
-        g.DrawCurve(pen1b, points, 0.2)
+        g.DrawCurve(pen1b, pt, 0.2)
     End Sub
     ''' <summary>
     ''' This is the dashed version of senho3, with modes. modori 0 labels sh and returns hr/bai; 1
@@ -950,16 +943,9 @@ Public Class Form61
                 Senatai = (hr)
         End Select
         If write = True Then
-            Dim pointt1 As New Point(ax, ay) ' 1点目
-            Dim pointt2 As New Point(tx1, nay) ' 2点目
-            Dim pointt3 As New Point(kx1, ky1) ' 3点目
-            Dim pointt4 As New Point(tx2, nby) ' 4点目
-            Dim pointt5 As New Point(nbx, bx1) ' 5点目
-            Dim pointt6 As New Point(kx2, ky2) ' 6点目
-            Dim pointt7 As New Point(tx3, ty1) ' 7点目
-            Dim pointt8 As New Point(bx, by) ' 8点目
-            Dim pointtt() As Point = New Point() {pointt1, pointt2, pointt3, pointt4, pointt5, pointt6, pointt7, pointt8} ' 描画する点
-            g.DrawCurve(npen, pointtt, 0.2)
+            Dim pt As Point() = {New Point(ax, ay), New Point(tx1, nay), New Point(kx1, ky1), New Point(tx2, nby),
+                                 New Point(nbx, bx1), New Point(kx2, ky2), New Point(tx3, ty1), New Point(bx, by)}
+            g.DrawCurve(npen, pt, 0.2)
         End If
     End Function
     ''' <summary>
@@ -1217,16 +1203,9 @@ Public Class Form61
                 Senatailong = (hr)
         End Select
         If write = True Then
-            Dim pointt1 As New Point(ax, ay) ' 1点目
-            Dim pointt2 As New Point(tx1, nay) ' 2点目
-            Dim pointt3 As New Point(kx1, ky1) ' 3点目
-            Dim pointt4 As New Point(tx2, nby) ' 4点目
-            Dim pointt5 As New Point(nbx, bx1) ' 5点目
-            Dim pointt6 As New Point(kx2, ky2) ' 6点目
-            Dim pointt7 As New Point(tx3, ty1) ' 7点目
-            Dim pointt8 As New Point(bx, by) ' 8点目
-            Dim pointtt() As Point = New Point() {pointt1, pointt2, pointt3, pointt4, pointt5, pointt6, pointt7, pointt8} ' 描画する点
-            g.DrawCurve(npen, pointtt, 0.2)
+            Dim pt As Point() = {New Point(ax, ay), New Point(tx1, nay), New Point(kx1, ky1), New Point(tx2, nby),
+                                 New Point(nbx, bx1), New Point(kx2, ky2), New Point(tx3, ty1), New Point(bx, by)}
+            g.DrawCurve(npen, pt, 0.2)
         End If
     End Function
     ''' <summary>
