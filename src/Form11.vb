@@ -1261,20 +1261,20 @@ Public Class Form11
     End Function
     Function Kouten(ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer, ByVal x3 As Integer, ByVal y3 As Integer, ByVal x4 As Integer, ByVal y4 As Integer) As Integer()
         Dim tyo(2) As Integer
-        Dim ax, ay, bx, by As Integer
+        Dim ax, ay, bunbo, bunsi As Integer
         ' Intersection of line P1P2 with line P3P4. With P3P4 horizontal (y3 = y4) this reduces to
         ' x = x2 + (y3 − y2)(x2 − x1)/(y2 − y1). For P1(100,100), P2(300,560) and y = 130 that is
         ' 300 − 430 × 200 / 460 ≈ 113. The lines must not be parallel: a zero denominator gives a
         ' non-finite Double, and converting it to Integer throws OverflowException. For
         ' coordinates under 600 each term stays below 600³ ≈ 2.2e8, so the sums fit in an Integer.
-        bx = ((y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1))
-        by = ((y3 - y2) * (x2 - x1) * (x4 - x3) + x2 * (y2 - y1) * (x4 - x3) - x3 * (y4 - y3) * (x2 - x1))
+        bunbo = ((y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1))
+        bunsi = ((y3 - y2) * (x2 - x1) * (x4 - x3) + x2 * (y2 - y1) * (x4 - x3) - x3 * (y4 - y3) * (x2 - x1))
         ' The "/" here is floating-point division, and assigning the result to an Integer rounds
         ' it to the nearest whole pixel.
-        ax = by / bx
-        by = ((x2 - x1) * (y4 - y3) - (x4 - x3) * (y2 - y1))
-        bx = ((x3 - x2) * (y2 - y1) * (y4 - y3) + y2 * (x2 - x1) * (y4 - y3) - y3 * (x4 - x3) * (y2 - y1))
-        ay = bx / by
+        ax = bunsi / bunbo
+        bunbo = ((x2 - x1) * (y4 - y3) - (x4 - x3) * (y2 - y1))
+        bunsi = ((x3 - x2) * (y2 - y1) * (y4 - y3) + y2 * (x2 - x1) * (y4 - y3) - y3 * (x4 - x3) * (y2 - y1))
+        ay = bunsi / bunbo
         tyo(1) = ax
         tyo(2) = ay
         Return tyo

@@ -1462,37 +1462,37 @@ Public Class Form31
         Dim kk(2) As Integer
         Dim KX As Integer
         Dim KY As Integer
-        Dim KX2 As Integer
-        Dim KY2 As Integer
+        Dim bunbo As Integer
+        Dim bunsi As Integer
         Dim gao As Boolean = False
         If gao = True Then
-            KY = (y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1)
-            KY2 = (x2 - x1) * (x4 - x3) * (y3 - y1) + (y2 - y1) * (x4 - x3) * x1 - (y4 - y3) * (x2 - x1) * x3
-            KX = KY2 / KY
+            bunbo = (y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1)
+            bunsi = (x2 - x1) * (x4 - x3) * (y3 - y1) + (y2 - y1) * (x4 - x3) * x1 - (y4 - y3) * (x2 - x1) * x3
+            KX = bunsi / bunbo
             If x1 <> x2 Then
-                KY2 = (y2 - y1) * (KX - x1) / (x2 - x1) + y1
+                KY = (y2 - y1) * (KX - x1) / (x2 - x1) + y1
             Else
-                KY2 = (y4 - y3) * (KX - x3) / (x4 - x3) + y3
+                KY = (y4 - y3) * (KX - x3) / (x4 - x3) + y3
             End If
         Else
-            ' KY is the cross product of the two directions and is zero for parallel lines. The
+            ' bunbo is the cross product of the two directions and is zero for parallel lines. The
             ' division then gives an infinite or NaN Double, and the Integer assignment throws
             ' OverflowException. All products are Integer; coordinate differences above about 1290
             ' can overflow Int32, while the 600 px figures stay near 10^8.
-            KY = (y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1)
-            KY2 = (y3 - y2) * (x2 - x1) * (x4 - x3) + x2 * (y2 - y1) * (x4 - x3) - x3 * (y4 - y3) * (x2 - x1)
+            bunbo = (y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1)
+            bunsi = (y3 - y2) * (x2 - x1) * (x4 - x3) + x2 * (y2 - y1) * (x4 - x3) - x3 * (y4 - y3) * (x2 - x1)
             ' Example from mon1 with E at x 150 and D at x 350: B(100,530)-D(350,130) meets
-            ' C(500,530)-E(150,130). KY = 240000 and the numerator is 64000000, so KX = 266.7,
-            ' rounded to 267.
-            KX = KY2 / KY
-            ' y uses the same formula with x and y swapped. Its denominator is -KY, and the
-            ' swapped numerator matches it in sign; in the example y comes out at 263.
-            KY2 = (x2 - x1) * (y4 - y3) - (x4 - x3) * (y2 - y1)
-            KX2 = (x3 - x2) * (y2 - y1) * (y4 - y3) + y2 * (x2 - x1) * (y4 - y3) - y3 * (x4 - x3) * (y2 - y1)
-            KY2 = KX2 / KY2
+            ' C(500,530)-E(150,130). bunbo = 240000 and bunsi = 64000000, so KX = 266.7, rounded
+            ' to 267.
+            KX = bunsi / bunbo
+            ' y uses the same formula with x and y swapped. Its denominator is the negated bunbo,
+            ' and the swapped numerator matches it in sign; in the example y comes out at 263.
+            bunbo = (x2 - x1) * (y4 - y3) - (x4 - x3) * (y2 - y1)
+            bunsi = (x3 - x2) * (y2 - y1) * (y4 - y3) + y2 * (x2 - x1) * (y4 - y3) - y3 * (x4 - x3) * (y2 - y1)
+            KY = bunsi / bunbo
         End If
         kk(1) = KX
-        kk(2) = KY2
+        kk(2) = KY
 
         Return kk
     End Function

@@ -1382,13 +1382,13 @@ Public Class Form41
         Dim pmx(2) As Integer
 
 
-        Dim kx1, ky1 As Integer
+        Dim bunbo, bunsi As Integer
         Dim mx, my As Integer
         Dim flag As Boolean = False
         If flag Then
-            kx1 = (y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1)
-            ky1 = (x2 - x1) * (x4 - x3) * (y3 - y1) + (y2 - y1) * (x4 - x3) * x1 - (y4 - y3) * (x2 - x1) * x3
-            mx = ky1 / kx1
+            bunbo = (y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1)
+            bunsi = (x2 - x1) * (x4 - x3) * (y3 - y1) + (y2 - y1) * (x4 - x3) * x1 - (y4 - y3) * (x2 - x1) * x3
+            mx = bunsi / bunbo
             If x1 <> x2 Then
                 my = (y2 - y1) * (mx - x1) / (x2 - x1) + y1
             Else
@@ -1398,19 +1398,18 @@ Public Class Form41
             ' Each term multiplies three coordinate values. With coordinates in the 0 to 600 range
             ' each term stays below about 2.2e8, inside Integer. Example: (0,0)-(10,10) with
             ' (0,10)-(10,0) gives x = 1000 / 200 = 5 and y = -1000 / -200 = 5.
-            Dim x, y As Integer
             '分母を求める
-            x = (y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1)
+            bunbo = (y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1)
             '分子を求める
-            y = (y3 - y2) * (x2 - x1) * (x4 - x3) + x2 * (y2 - y1) * (x4 - x3) - x3 * (y4 - y3) * (x2 - x1)
+            bunsi = (y3 - y2) * (x2 - x1) * (x4 - x3) + x2 * (y2 - y1) * (x4 - x3) - x3 * (y4 - y3) * (x2 - x1)
             'Ｘを求める
-            mx = y / x
+            mx = bunsi / bunbo
             '分母を求める
-            y = (x2 - x1) * (y4 - y3) - (x4 - x3) * (y2 - y1)
+            bunbo = (x2 - x1) * (y4 - y3) - (x4 - x3) * (y2 - y1)
             '分子を求める
-            x = (x3 - x2) * (y2 - y1) * (y4 - y3) + y2 * (x2 - x1) * (y4 - y3) - y3 * (x4 - x3) * (y2 - y1)
+            bunsi = (x3 - x2) * (y2 - y1) * (y4 - y3) + y2 * (x2 - x1) * (y4 - y3) - y3 * (x4 - x3) * (y2 - y1)
             'Ｙを求める
-            my = x / y
+            my = bunsi / bunbo
         End If
         pmx(1) = mx
         pmx(2) = my

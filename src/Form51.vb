@@ -1283,13 +1283,13 @@ Public Class Form51
     ''' </summary>
     Function Kouten(x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer, x3 As Integer, y3 As Integer, x4 As Integer, y4 As Integer) As Integer()
         Dim syuturyoku(2) As Integer
-        Dim x, y, x11, y11, bunsi, bunbo As Integer
+        Dim x, y, bunsi, bunbo As Integer
         Dim hosei As Boolean
         hosei = False
         If hosei Then
-            x11 = (y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1)
-            y11 = (x2 - x1) * (x4 - x3) * (y3 - y1) + (y2 - y1) * (x4 - x3) * x1 - (y4 - y3) * (x2 - x1) * x3
-            x = y11 / x11
+            bunbo = (y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1)
+            bunsi = (x2 - x1) * (x4 - x3) * (y3 - y1) + (y2 - y1) * (x4 - x3) * x1 - (y4 - y3) * (x2 - x1) * x3
+            x = bunsi / bunbo
             If x1 <> x2 Then
                 y = (y2 - y1) * (x - x1) / (x2 - x1) + y1
             Else
@@ -1302,9 +1302,9 @@ Public Class Form51
             bunbo = (y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1)
             bunsi = (y3 - y2) * (x2 - x1) * (x4 - x3) + x2 * (y2 - y1) * (x4 - x3) - x3 * (y4 - y3) * (x2 - x1)
             x = bunsi / bunbo
-            bunsi = (x2 - x1) * (y4 - y3) - (x4 - x3) * (y2 - y1)
-            bunbo = (x3 - x2) * (y2 - y1) * (y4 - y3) + y2 * (x2 - x1) * (y4 - y3) - y3 * (x4 - x3) * (y2 - y1)
-            y = bunbo / bunsi
+            bunbo = (x2 - x1) * (y4 - y3) - (x4 - x3) * (y2 - y1)
+            bunsi = (x3 - x2) * (y2 - y1) * (y4 - y3) + y2 * (x2 - x1) * (y4 - y3) - y3 * (x4 - x3) * (y2 - y1)
+            y = bunsi / bunbo
         End If
         syuturyoku(1) = x
         syuturyoku(2) = y

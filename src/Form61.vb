@@ -1330,9 +1330,9 @@ Public Class Form61
             bunbo = (y2 - y1) * (x4 - x3) - (y4 - y3) * (x2 - x1)
             bunsi = (y3 - y2) * (x2 - x1) * (x4 - x3) + x2 * (y2 - y1) * (x4 - x3) - x3 * (y4 - y3) * (x2 - x1)
             bx = bunsi / bunbo
-            bunsi = (x2 - x1) * (y4 - y3) - (x4 - x3) * (y2 - y1)
-            bunbo = (x3 - x2) * (y2 - y1) * (y4 - y3) + y2 * (x2 - x1) * (y4 - y3) - y3 * (x4 - x3) * (y2 - y1)
-            by = bunbo / bunsi
+            bunbo = (x2 - x1) * (y4 - y3) - (x4 - x3) * (y2 - y1)
+            bunsi = (x3 - x2) * (y2 - y1) * (y4 - y3) + y2 * (x2 - x1) * (y4 - y3) - y3 * (x4 - x3) * (y2 - y1)
+            by = bunsi / bunbo
         End If
         gg(1) = bx
         gg(2) = by
