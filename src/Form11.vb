@@ -1545,16 +1545,16 @@ Public Class Form11
                 Case = 2
                     bb = bb - soto
             End Select
-            Dim kari = 1
-            ' kari ends as the largest common divisor up to 100, and never less than 1. When bb is
-            ' 0, every kk divides it, so kari comes from sita alone.
+            Dim gcd = 1
+            ' gcd ends as the largest common divisor up to 100, and never less than 1. When bb is
+            ' 0, every kk divides it, so gcd comes from sita alone.
             For kk = 1 To 100
                 If bb Mod kk = 0 And sita Mod kk = 0 Then
-                    kari = kk
+                    gcd = kk
                 End If
             Next
-            bb = bb / kari
-            sita = sita / kari
+            bb = bb / gcd
+            sita = sita / gcd
             If bb = 0 Then
                 st = ""
             Else

@@ -1850,7 +1850,7 @@ Public Class Form31
         Dim str3 As String
         Dim rutoaa1 As String = soto.ToString
         Dim str5, ni As String
-        Dim nax, sa, jj As Integer
+        Dim nax, sa, gcd As Integer
         ' Cleared first because every call reuses the strip.
         g4.FillRectangle(Brushes.White, 0, 0, 400, 50)
 
@@ -1866,17 +1866,17 @@ Public Class Form31
                 Case 2
                     bb = bb - soto
             End Select
-            jj = 1
+            gcd = 1
             ' Keeps the largest common divisor no greater than 100, so larger common factors stay:
             ' 202/404 only reduces to 101/202. When bb is 0, every i divides it and sita is
             ' reduced by its own largest divisor up to 100.
             For i = 1 To 100
                 If bb Mod i = 0 And sita Mod i = 0 Then
-                    jj = i
+                    gcd = i
                 End If
             Next
-            bb = bb / jj
-            sita = sita / jj
+            bb = bb / gcd
+            sita = sita / gcd
             If bb = 0 Then
                 str3 = ""
             Else

@@ -1717,16 +1717,16 @@ Public Class Form41
                 Case 2
                     bb = bb - soto
             End Select
-            Dim wakaru As Integer = 1
+            Dim gcd As Integer = 1
             ' Keeps the largest common divisor up to 100; common factors above 100 stay. With bb =
             ' 0 every k divides bb, so a sita of 100 or less drops to 1.
             For k = 1 To 100
                 If bb Mod k = 0 And sita Mod k = 0 Then
-                    wakaru = k
+                    gcd = k
                 End If
             Next
-            bb = bb / wakaru
-            sita = sita / wakaru
+            bb = bb / gcd
+            sita = sita / gcd
             If bb = 0 Then znum1 = "" Else znum1 = bb.ToString
 
 

@@ -1576,14 +1576,14 @@ Public Class Form51
                 Case 2
                     bb = bb - soto
             End Select
-            Dim ji As Integer = 1
+            Dim gcd As Integer = 1
             For i = 1 To 100
                 If bb Mod i = 0 And sita Mod i = 0 Then
-                    ji = i
+                    gcd = i
                 End If
             Next
-            bb = bb / ji
-            sita = sita / ji
+            bb = bb / gcd
+            sita = sita / gcd
             If bb = 0 Then
                 BB1 = ""
             Else

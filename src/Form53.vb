@@ -570,17 +570,17 @@ Public Class Form53
                 Case 2
                     bb = bb - soto
             End Select
-            Dim x As Integer = 1
+            Dim gcd As Integer = 1
             ' Finds the largest common divisor up to 100 only; larger common factors stay. When bb
             ' is 0 every A divides it, so sita is reduced by its own largest divisor up to 100.
             For A = 1 To 100
                 If bb Mod A = 0 And sita Mod A = 0 Then
-                    x = A
+                    gcd = A
                 End If
             Next
-            ' x divides both values, so the division is exact and CInt does not round.
-            bb = CInt(bb / x)
-            sita = CInt(sita / x)
+            ' gcd divides both values, so the division is exact and CInt does not round.
+            bb = CInt(bb / gcd)
+            sita = CInt(sita / gcd)
             If bb = 0 Then
                 bbs = ""
             Else

@@ -1617,7 +1617,7 @@ Public Class Form61
         Dim me1 As String = soto.ToString
         Dim mae As String
         Dim soc As Integer = 0
-        Dim kou As Integer
+        Dim gcd As Integer
         Dim kx1 As Integer
 
         ' With naka = 1 the root is 1, so soto is added to or subtracted from bb and the fraction
@@ -1629,16 +1629,16 @@ Public Class Form61
                 Case 2
                     bb -= soto
             End Select
-            kou = 1
-            ' kou is the largest common divisor up to 100. When bb is 0 every i divides it, so kou
+            gcd = 1
+            ' gcd is the largest common divisor up to 100. When bb is 0 every i divides it, so gcd
             ' is the largest divisor of sita up to 100.
             For i = 1 To 100
                 If bb Mod i = 0 And sita Mod i = 0 Then
-                    kou = i
+                    gcd = i
                 End If
             Next
-            bb /= kou
-            sita /= kou
+            bb /= gcd
+            sita /= gcd
             If bb = 0 Then
                 myu = ""
             Else

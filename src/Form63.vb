@@ -568,19 +568,19 @@ Public Class Form63
             End Select
 
             '約分する
-            Dim yakubun As Integer = 1
+            Dim gcd As Integer = 1
             ' Keeps the largest a up to 100 that divides both, so 6/8 becomes 3/4. Common factors
             ' above 100 are not removed. With bb = 0 every a divides bb, so sita drops to its
             ' largest divisor up to 100, and 0/8 becomes 0/1.
             For a = 1 To 100
                 If bb Mod a = 0 And sita Mod a = 0 Then
-                    yakubun = a
+                    gcd = a
                 End If
             Next
             ' / yields a Double that is stored back into the Integer; the result is exact because
-            ' yakubun divides both values.
-            bb /= yakubun
-            sita /= yakubun
+            ' gcd divides both values.
+            bb /= gcd
+            sita /= gcd
 
             '答えを書く
             If bb = 0 Then
