@@ -578,9 +578,9 @@ Public Class Form53
                     gcd = A
                 End If
             Next
-            ' gcd divides both values, so the division is exact and CInt does not round.
-            bb = CInt(bb / gcd)
-            sita = CInt(sita / gcd)
+            ' gcd divides both values, so the division is exact.
+            bb = bb / gcd
+            sita = sita / gcd
             If bb = 0 Then
                 bbs = ""
             Else
@@ -682,7 +682,7 @@ Public Class Form53
                 g4.DrawLine(pen1b, 3, 26, moji + bans.Length * 14 + 5 + 2, 26)
                 ' Centres the denominator under the whole numerator, from x 3 to the end of the
                 ' overline.
-                y = CInt((moji + bans.Length * 14 + 5 + 2 - 3 - shita.Length * 14) / 2)
+                y = (moji + bans.Length * 14 + 5 + 2 - 3 - shita.Length * 14) / 2
                 g4.DrawString(shita, fnt, Brushes.Black, y, 25)
                 moji = moji + bans.Length * 14 + 7
             End If
