@@ -195,22 +195,22 @@ Public Class Form11
                     If ko2 = "1" Then
                         g.DrawString(ko, fnt, Brushes.Black, xx + i, yy)
                         i = i + ko.Length * 15
-                        j = j + ko.ToString.Length
+                        j = j + ko.Length
                     Else
                         ' A shorter numerator is moved right 7 px per missing digit so it sits
                         ' over the middle of the bar. For "#3/16#", kg = 7 and the bar is 2 × 13 +
                         ' 5 = 31 px long. The numerator is drawn 12 px above the text line, the
                         ' denominator 11 px below it, and the bar 13 px below it.
-                        If ko.ToString.Length < ko2.ToString.Length Then
-                            kg = (ko2.ToString.Length - ko.ToString.Length) * 7
-                            g.DrawString(ko.ToString, fnt, Brushes.Black, xx + i + 5 + kg, yy - 12)
-                            g.DrawString(ko2.ToString, fnt, Brushes.Black, xx + i + 5, 23 + yy - 12)
-                            gradx = ko2.ToString.Length * 13 + 5
+                        If ko.Length < ko2.Length Then
+                            kg = (ko2.Length - ko.Length) * 7
+                            g.DrawString(ko, fnt, Brushes.Black, xx + i + 5 + kg, yy - 12)
+                            g.DrawString(ko2, fnt, Brushes.Black, xx + i + 5, 23 + yy - 12)
+                            gradx = ko2.Length * 13 + 5
                             g.DrawLine(pen1b, xx + i + 5, 25 + yy - 12, xx + i + gradx + 7, 25 + yy - 12)
                             i = i + gradx + 7 + 5
-                            j = j + ko2.ToString.Length + 1
+                            j = j + ko2.Length + 1
                         Else
-                            kg = (ko.ToString.Length - ko2.ToString.Length) * 7
+                            kg = (ko.Length - ko2.Length) * 7
                             mo2 = xx + i + 5
                             mo3 = 0
                             mo4 = 0
@@ -253,11 +253,11 @@ Public Class Form11
                                     g.DrawLine(pen1b, mo3, yy - 11, mo5, yy - 11)
                                 End If
                             End If
-                            g.DrawString(ko2.ToString, fnt, Brushes.Black, xx + i + 5 + kg + sss, 23 + yy - 12)
-                            gradx = ko.ToString.Length * 13 + 5
+                            g.DrawString(ko2, fnt, Brushes.Black, xx + i + 5 + kg + sss, 23 + yy - 12)
+                            gradx = ko.Length * 13 + 5
                             g.DrawLine(pen1b, xx + i + 5, 25 + yy - 12, xx + i + gradx + 7 + sm, 25 + yy - 12)
                             i = i + gradx + 7 + 5 + sm
-                            j = j + ko.ToString.Length + 1
+                            j = j + ko.Length + 1
                         End If
                     End If
                 End If
@@ -390,18 +390,18 @@ Public Class Form11
                     If ko2 = "1" Then
                         g3.DrawString(ko, fnt, Brushes.Black, xx + i, yy)
                         i = i + ko.Length * 15
-                        j = j + ko.ToString.Length
+                        j = j + ko.Length
                     Else
-                        If ko.ToString.Length < ko2.ToString.Length Then
-                            kg = (ko2.ToString.Length - ko.ToString.Length) * 7
-                            g3.DrawString(ko.ToString, fnt, Brushes.Black, xx + i + 5 + kg, yy - 12)
-                            g3.DrawString(ko2.ToString, fnt, Brushes.Black, xx + i + 5, 23 + yy - 12)
-                            gradx = ko2.ToString.Length * 13 + 5
+                        If ko.Length < ko2.Length Then
+                            kg = (ko2.Length - ko.Length) * 7
+                            g3.DrawString(ko, fnt, Brushes.Black, xx + i + 5 + kg, yy - 12)
+                            g3.DrawString(ko2, fnt, Brushes.Black, xx + i + 5, 23 + yy - 12)
+                            gradx = ko2.Length * 13 + 5
                             g3.DrawLine(pen1b, xx + i + 5, 25 + yy - 12, xx + i + gradx + 7, 25 + yy - 12)
                             i = i + gradx + 7 + 5
-                            j = j + ko2.ToString.Length + 1
+                            j = j + ko2.Length + 1
                         Else
-                            kg = (ko.ToString.Length - ko2.ToString.Length) * 7
+                            kg = (ko.Length - ko2.Length) * 7
                             mo2 = xx + i + 5
                             mo3 = 0
                             mo4 = 0
@@ -439,11 +439,11 @@ Public Class Form11
                                     g3.DrawLine(pen1b, mo3, yy - 11, mo5, yy - 11)
                                 End If
                             End If
-                            g3.DrawString(ko2.ToString, fnt, Brushes.Black, xx + i + 5 + kg + sss, 23 + yy - 12)
-                            gradx = ko.ToString.Length * 13 + 5
+                            g3.DrawString(ko2, fnt, Brushes.Black, xx + i + 5 + kg + sss, 23 + yy - 12)
+                            gradx = ko.Length * 13 + 5
                             g3.DrawLine(pen1b, xx + i + 5, 25 + yy - 12, xx + i + gradx + 7 + sm, 25 + yy - 12)
                             i = i + gradx + 7 + 5 + sm
-                            j = j + ko.ToString.Length + 1
+                            j = j + ko.Length + 1
                         End If
                     End If
                 End If
@@ -799,18 +799,18 @@ Public Class Form11
                             If ko2 = "1" Then
                                 g.DrawString(ko, fnt1, Brushes.Black, hosenx + moji2, hoseny)
                                 moji2 = moji2 + ko.Length * 15
-                                jj = jj + ko.ToString.Length
+                                jj = jj + ko.Length
                             Else
-                                If ko.ToString.Length < ko2.ToString.Length Then
-                                    Dim kyori2 As Integer = (ko2.ToString.Length - ko.ToString.Length) * 7
-                                    g.DrawString(ko.ToString, fnt1, Brushes.Black, hosenx + moji2 + 5 + kyori2, hoseny - 13)
-                                    g.DrawString(ko2.ToString, fnt1, Brushes.Black, hosenx + moji2 + 5, 23 + hoseny - 12)
-                                    gradx = ko2.ToString.Length * 13 + 5
+                                If ko.Length < ko2.Length Then
+                                    Dim kyori2 As Integer = (ko2.Length - ko.Length) * 7
+                                    g.DrawString(ko, fnt1, Brushes.Black, hosenx + moji2 + 5 + kyori2, hoseny - 13)
+                                    g.DrawString(ko2, fnt1, Brushes.Black, hosenx + moji2 + 5, 23 + hoseny - 12)
+                                    gradx = ko2.Length * 13 + 5
                                     g.DrawLine(pen2b, hosenx + moji2 + 5, 25 + hoseny - 12, hosenx + moji2 + gradx + 7, 25 + hoseny - 12)
                                     moji2 = moji2 + gradx + 7 + 5
-                                    jj = jj + ko2.ToString.Length + 1
+                                    jj = jj + ko2.Length + 1
                                 Else
-                                    Dim kyori2 As Integer = (ko.ToString.Length - ko2.ToString.Length) * 7
+                                    Dim kyori2 As Integer = (ko.Length - ko2.Length) * 7
                                     Dim mo3 As Integer = hosenx + moji2 + 5
                                     Dim mo4 As Integer = 0
                                     sm = 0
@@ -833,8 +833,8 @@ Public Class Form11
 
                                         g.DrawLine(pen2b, mo4, hoseny - 12 + 2, mo5, hoseny - 12 + +2)
                                     End If
-                                    g.DrawString(ko2.ToString, fnt1, Brushes.Black, hosenx + moji2 + 5 + kyori2 + sss, 23 + hoseny - 12)
-                                    gradx = ko.ToString.Length * 13 + 5
+                                    g.DrawString(ko2, fnt1, Brushes.Black, hosenx + moji2 + 5 + kyori2 + sss, 23 + hoseny - 12)
+                                    gradx = ko.Length * 13 + 5
                                     g.DrawLine(pen2b, hosenx + moji2 + 5, 25 + hoseny - 12, hosenx + moji2 + gradx + 7 + sm, 25 + hoseny - 12)
                                 End If
                             End If
@@ -1062,18 +1062,18 @@ Public Class Form11
                             If ko2 = "1" Then
                                 g.DrawString(ko, fnt1, Brushes.Black, hosenx + moji2, hoseny)
                                 moji2 = moji2 + ko.Length * 15
-                                jj = jj + ko.ToString.Length
+                                jj = jj + ko.Length
                             Else
-                                If ko.ToString.Length < ko2.ToString.Length Then
-                                    Dim kyori2 As Integer = (ko2.ToString.Length - ko.ToString.Length) * 7
-                                    g.DrawString(ko.ToString, fnt1, Brushes.Black, hosenx + moji2 + 5 + kyori2, hoseny - 13)
-                                    g.DrawString(ko2.ToString, fnt1, Brushes.Black, hosenx + moji2 + 5, 23 + hoseny - 12)
-                                    gradx = ko2.ToString.Length * 13 + 5
+                                If ko.Length < ko2.Length Then
+                                    Dim kyori2 As Integer = (ko2.Length - ko.Length) * 7
+                                    g.DrawString(ko, fnt1, Brushes.Black, hosenx + moji2 + 5 + kyori2, hoseny - 13)
+                                    g.DrawString(ko2, fnt1, Brushes.Black, hosenx + moji2 + 5, 23 + hoseny - 12)
+                                    gradx = ko2.Length * 13 + 5
                                     g.DrawLine(pen2b, hosenx + moji2 + 5, 25 + hoseny - 12, hosenx + moji2 + gradx + 7, 25 + hoseny - 12)
                                     moji2 = moji2 + gradx + 7 + 5
-                                    jj = jj + ko2.ToString.Length + 1
+                                    jj = jj + ko2.Length + 1
                                 Else
-                                    Dim kyori2 As Integer = (ko.ToString.Length - ko2.ToString.Length) * 7
+                                    Dim kyori2 As Integer = (ko.Length - ko2.Length) * 7
                                     Dim mo3 As Integer = hosenx + moji2 + 5
                                     Dim mo4 As Integer = 0
                                     sm = 0
@@ -1096,8 +1096,8 @@ Public Class Form11
 
                                         g.DrawLine(pen2b, mo4, hoseny - 12 + 2, mo5, hoseny - 12 + +2)
                                     End If
-                                    g.DrawString(ko2.ToString, fnt1, Brushes.Black, hosenx + moji2 + 5 + kyori2 + sss, 23 + hoseny - 12)
-                                    gradx = ko.ToString.Length * 13 + 5
+                                    g.DrawString(ko2, fnt1, Brushes.Black, hosenx + moji2 + 5 + kyori2 + sss, 23 + hoseny - 12)
+                                    gradx = ko.Length * 13 + 5
                                     g.DrawLine(pen2b, hosenx + moji2 + 5, 25 + hoseny - 12, hosenx + moji2 + gradx + 7 + sm, 25 + hoseny - 12)
                                 End If
                             End If

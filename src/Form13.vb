@@ -199,18 +199,18 @@ Public Class Form13
                     If ko2 = "1" Then
                         g3.DrawString(ko, fnt, Brushes.Black, xx + i, yy)
                         i = i + ko.Length * 15
-                        j = j + ko.ToString.Length
+                        j = j + ko.Length
                     Else
-                        If ko.ToString.Length < ko2.ToString.Length Then
-                            kg = (ko2.ToString.Length - ko.ToString.Length) * 7
-                            g3.DrawString(ko.ToString, fnt, Brushes.Black, xx + i + 5 + kg, yy - 12)
-                            g3.DrawString(ko2.ToString, fnt, Brushes.Black, xx + i + 5, 23 + yy - 12)
-                            gradx = ko2.ToString.Length * 13 + 5
+                        If ko.Length < ko2.Length Then
+                            kg = (ko2.Length - ko.Length) * 7
+                            g3.DrawString(ko, fnt, Brushes.Black, xx + i + 5 + kg, yy - 12)
+                            g3.DrawString(ko2, fnt, Brushes.Black, xx + i + 5, 23 + yy - 12)
+                            gradx = ko2.Length * 13 + 5
                             g3.DrawLine(pen1b, xx + i + 5, 25 + yy - 12, xx + i + gradx + 7, 25 + yy - 12)
                             i = i + gradx + 7 + 5
-                            j = j + ko2.ToString.Length + 1
+                            j = j + ko2.Length + 1
                         Else
-                            kg = (ko.ToString.Length - ko2.ToString.Length) * 7
+                            kg = (ko.Length - ko2.Length) * 7
                             mo2 = xx + i + 5
                             mo3 = 0
                             mo4 = 0
@@ -248,11 +248,11 @@ Public Class Form13
                                     g3.DrawLine(pen1b, mo3, yy - 11, mo5, yy - 11)
                                 End If
                             End If
-                            g3.DrawString(ko2.ToString, fnt, Brushes.Black, xx + i + 5 + kg + sss, 23 + yy - 12)
-                            gradx = ko.ToString.Length * 13 + 5
+                            g3.DrawString(ko2, fnt, Brushes.Black, xx + i + 5 + kg + sss, 23 + yy - 12)
+                            gradx = ko.Length * 13 + 5
                             g3.DrawLine(pen1b, xx + i + 5, 25 + yy - 12, xx + i + gradx + 7 + sm, 25 + yy - 12)
                             i = i + gradx + 7 + 5 + sm
-                            j = j + ko.ToString.Length + 1
+                            j = j + ko.Length + 1
                         End If
                     End If
                 End If

@@ -229,27 +229,27 @@ Public Class Form21
                                                 If fnb = "1" Then
                                                     g.DrawString(fni, fnt, Brushes.Black, xx + totyu, yy)
                                                     totyu = totyu + fni.Length * 15
-                                                    syugi = syugi + fni.ToString.Length
+                                                    syugi = syugi + fni.Length
                                                 Else
                                                     ' A shorter numerator is centred over the
                                                     ' denominator, 7 px (half a 14 px digit) per missing
                                                     ' character. The bar is 13 px per denominator
                                                     ' character plus 5.
-                                                    If fni.ToString.Length < fnb.ToString.Length Then
-                                                        Dim ido As Integer = (fnb.ToString.Length - fni.ToString.Length) * 7
-                                                        g.DrawString(fni.ToString, fnt, Brushes.Black, xx + totyu + 5 + ido, yy - 12)
-                                                        g.DrawString(fnb.ToString, fnt, Brushes.Black, xx + totyu + 5, 23 + yy - 12)
-                                                        Dim syo As Integer = fnb.ToString.Length * 13 + 5
+                                                    If fni.Length < fnb.Length Then
+                                                        Dim ido As Integer = (fnb.Length - fni.Length) * 7
+                                                        g.DrawString(fni, fnt, Brushes.Black, xx + totyu + 5 + ido, yy - 12)
+                                                        g.DrawString(fnb, fnt, Brushes.Black, xx + totyu + 5, 23 + yy - 12)
+                                                        Dim syo As Integer = fnb.Length * 13 + 5
                                                         g.DrawLine(pen1b, xx + totyu + 5, 25 + yy - 12, xx + totyu + syo + 7, 25 + yy - 12)
                                                         totyu = totyu + syo + 7 + 5
-                                                        syugi = syugi + fnb.ToString.Length + 1
+                                                        syugi = syugi + fnb.Length + 1
                                                     Else
                                                         ' Numerator at least as long as the denominator,
                                                         ' possibly holding √ or Æ. Example "#12/5#": the
                                                         ' denominator moves (2 − 1) × 7 = 7 px right and syo
                                                         ' = 2 × 13 + 5 = 31. The bar runs from +5 to +38 px
                                                         ' and totyu advances 43 px.
-                                                        Dim ido As Integer = (fni.ToString.Length - fnb.ToString.Length) * 7
+                                                        Dim ido As Integer = (fni.Length - fnb.Length) * 7
                                                         Dim ido2 As Integer = xx + totyu + 5
                                                         Dim plus As Integer = 0
                                                         Dim plus2 As Integer = 0
@@ -294,11 +294,11 @@ Public Class Form21
                                                                 g.DrawLine(pen1b, plus2, yy - 11, plus3, yy - 11)
                                                             End If
                                                         End If
-                                                        g.DrawString(fnb.ToString, fnt, Brushes.Black, xx + totyu + 5 + ido + tasu, 23 + yy - 12)
-                                                        Dim syo As Integer = fni.ToString.Length * 13 + 5
+                                                        g.DrawString(fnb, fnt, Brushes.Black, xx + totyu + 5 + ido + tasu, 23 + yy - 12)
+                                                        Dim syo As Integer = fni.Length * 13 + 5
                                                         g.DrawLine(pen1b, xx + totyu + 5, 25 + yy - 12, xx + totyu + syo + 7 + plus, 25 + yy - 12)
                                                         totyu = totyu + syo + 7 + 5 + plus
-                                                        syugi = syugi + fni.ToString.Length + 1
+                                                        syugi = syugi + fni.Length + 1
 
                                                     End If
                                                 End If
@@ -453,18 +453,18 @@ Public Class Form21
                                                 If fnb = "1" Then
                                                     g3.DrawString(fni, fnt, Brushes.Black, xx + totyu, yy)
                                                     totyu = totyu + fni.Length * 15
-                                                    syugi = syugi + fni.ToString.Length
+                                                    syugi = syugi + fni.Length
                                                 Else
-                                                    If fni.ToString.Length < fnb.ToString.Length Then
-                                                        Dim ido As Integer = (fnb.ToString.Length - fni.ToString.Length) * 7
-                                                        g3.DrawString(fni.ToString, fnt, Brushes.Black, xx + totyu + 5 + ido, yy - 12)
-                                                        g3.DrawString(fnb.ToString, fnt, Brushes.Black, xx + totyu + 5, 23 + yy - 12)
-                                                        Dim syo As Integer = fnb.ToString.Length * 13 + 5
+                                                    If fni.Length < fnb.Length Then
+                                                        Dim ido As Integer = (fnb.Length - fni.Length) * 7
+                                                        g3.DrawString(fni, fnt, Brushes.Black, xx + totyu + 5 + ido, yy - 12)
+                                                        g3.DrawString(fnb, fnt, Brushes.Black, xx + totyu + 5, 23 + yy - 12)
+                                                        Dim syo As Integer = fnb.Length * 13 + 5
                                                         g3.DrawLine(pen1b, xx + totyu + 5, 25 + yy - 12, xx + totyu + syo + 7, 25 + yy - 12)
                                                         totyu = totyu + syo + 7 + 5
-                                                        syugi = syugi + fnb.ToString.Length + 1
+                                                        syugi = syugi + fnb.Length + 1
                                                     Else
-                                                        Dim ido As Integer = (fni.ToString.Length - fnb.ToString.Length) * 7
+                                                        Dim ido As Integer = (fni.Length - fnb.Length) * 7
                                                         Dim ido2 As Integer = xx + totyu + 5
                                                         Dim plus As Integer = 0
                                                         Dim plus2 As Integer = 0
@@ -502,11 +502,11 @@ Public Class Form21
                                                                 g3.DrawLine(pen1b, plus2, yy - 11, plus3, yy - 11)
                                                             End If
                                                         End If
-                                                        g3.DrawString(fnb.ToString, fnt, Brushes.Black, xx + totyu + 5 + ido + tasu, 23 + yy - 12)
-                                                        Dim syo As Integer = fni.ToString.Length * 13 + 5
+                                                        g3.DrawString(fnb, fnt, Brushes.Black, xx + totyu + 5 + ido + tasu, 23 + yy - 12)
+                                                        Dim syo As Integer = fni.Length * 13 + 5
                                                         g3.DrawLine(pen1b, xx + totyu + 5, 25 + yy - 12, xx + totyu + syo + 7 + plus, 25 + yy - 12)
                                                         totyu = totyu + syo + 7 + 5 + plus
-                                                        syugi = syugi + fni.ToString.Length + 1
+                                                        syugi = syugi + fni.Length + 1
 
                                                     End If
                                                 End If

@@ -211,18 +211,18 @@ Public Class Form23
                                                 If fnb = "1" Then
                                                     g3.DrawString(fni, fnt, Brushes.Black, xx + totyu, yy)
                                                     totyu = totyu + fni.Length * 15
-                                                    syugi = syugi + fni.ToString.Length
+                                                    syugi = syugi + fni.Length
                                                 Else
-                                                    If fni.ToString.Length < fnb.ToString.Length Then
-                                                        Dim ido As Integer = (fnb.ToString.Length - fni.ToString.Length) * 7
-                                                        g3.DrawString(fni.ToString, fnt, Brushes.Black, xx + totyu + 5 + ido, yy - 12)
-                                                        g3.DrawString(fnb.ToString, fnt, Brushes.Black, xx + totyu + 5, 23 + yy - 12)
-                                                        Dim syo As Integer = fnb.ToString.Length * 13 + 5
+                                                    If fni.Length < fnb.Length Then
+                                                        Dim ido As Integer = (fnb.Length - fni.Length) * 7
+                                                        g3.DrawString(fni, fnt, Brushes.Black, xx + totyu + 5 + ido, yy - 12)
+                                                        g3.DrawString(fnb, fnt, Brushes.Black, xx + totyu + 5, 23 + yy - 12)
+                                                        Dim syo As Integer = fnb.Length * 13 + 5
                                                         g3.DrawLine(pen1b, xx + totyu + 5, 25 + yy - 12, xx + totyu + syo + 7, 25 + yy - 12)
                                                         totyu = totyu + syo + 7 + 5
-                                                        syugi = syugi + fnb.ToString.Length + 1
+                                                        syugi = syugi + fnb.Length + 1
                                                     Else
-                                                        Dim ido As Integer = (fni.ToString.Length - fnb.ToString.Length) * 7
+                                                        Dim ido As Integer = (fni.Length - fnb.Length) * 7
                                                         Dim ido2 As Integer = xx + totyu + 5
                                                         Dim plus As Integer = 0
                                                         Dim plus2 As Integer = 0
@@ -260,11 +260,11 @@ Public Class Form23
                                                                 g3.DrawLine(pen1b, plus2, yy - 11, plus3, yy - 11)
                                                             End If
                                                         End If
-                                                        g3.DrawString(fnb.ToString, fnt, Brushes.Black, xx + totyu + 5 + ido + tasu, 23 + yy - 12)
-                                                        Dim syo As Integer = fni.ToString.Length * 13 + 5
+                                                        g3.DrawString(fnb, fnt, Brushes.Black, xx + totyu + 5 + ido + tasu, 23 + yy - 12)
+                                                        Dim syo As Integer = fni.Length * 13 + 5
                                                         g3.DrawLine(pen1b, xx + totyu + 5, 25 + yy - 12, xx + totyu + syo + 7 + plus, 25 + yy - 12)
                                                         totyu = totyu + syo + 7 + 5 + plus
-                                                        syugi = syugi + fni.ToString.Length + 1
+                                                        syugi = syugi + fni.Length + 1
 
                                                     End If
                                                 End If

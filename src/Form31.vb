@@ -221,27 +221,27 @@ Public Class Form31
                     If str2 = "1" Then
                         g.DrawString(str1, fnt, Brushes.Black, xx + c, yy) 'x
                         c = c + str1.Length * 15
-                        d += str1.ToString.Length
+                        d += str1.Length
 
                     Else
                         '分子分母の大きさを比較
-                        If str1.ToString.Length < str2.ToString.Length Then
+                        If str1.Length < str2.Length Then
                             ' The shorter part is shifted right 7 px per missing character, half a
                             ' glyph, to centre it. For "#3/10#" the numerator moves 7 px, the bar
                             ' is 2·13 + 5 = 31 px long and ends at xx + c + 38, and c advances 31
                             ' + 12 = 43.
-                            kk = (str2.ToString.Length - str1.ToString.Length) * 7
-                            g.DrawString(str1.ToString, fnt, Brushes.Black, xx + c + 5 + kk, yy - 12)
-                            g.DrawString(str2.ToString, fnt, Brushes.Black, xx + c + 5, 23 + yy - 12)
-                            ll = str2.ToString.Length * 13 + 5
+                            kk = (str2.Length - str1.Length) * 7
+                            g.DrawString(str1, fnt, Brushes.Black, xx + c + 5 + kk, yy - 12)
+                            g.DrawString(str2, fnt, Brushes.Black, xx + c + 5, 23 + yy - 12)
+                            ll = str2.Length * 13 + 5
                             g.DrawLine(pen1b, xx + c + 5, 25 + yy - 12, xx + c + ll + 7, 25 + yy - 12)
                             c = c + ll + 7 + 5
-                            d += str2.ToString.Length + 1
+                            d += str2.Length + 1
                         Else
                             ' When the numerator is at least as long as the denominator, it is
                             ' drawn one character at a time so that a "√" inside it gets its own
                             ' overbar.
-                            kk = (str1.ToString.Length - str2.ToString.Length) * 7 '記号以外の文字
+                            kk = (str1.Length - str2.Length) * 7 '記号以外の文字
 
                             mm = xx + c + 5
                             nn = 0
@@ -287,13 +287,13 @@ Public Class Form31
                                 End If
                             End If
                             '分母
-                            g.DrawString(str2.ToString, fnt, Brushes.Black, xx + c + 5 + kk + ory, 23 + yy - 12)
+                            g.DrawString(str2, fnt, Brushes.Black, xx + c + 5 + kk + ory, 23 + yy - 12)
                             ' The bar length is 13 px per numerator character plus 5, and asx adds
                             ' 6 px when the numerator holds a radical.
-                            ll = str1.ToString.Length * 13 + 5
+                            ll = str1.Length * 13 + 5
                             g.DrawLine(pen1b, xx + c + 5, 25 + yy - 12, xx + c + ll + 7 + asx, 25 + yy - 12)
                             c = c + ll + 7 + 5 + asx
-                            d += str1.ToString.Length + 1
+                            d += str1.Length + 1
                         End If
                     End If
                 End If
@@ -424,20 +424,20 @@ Public Class Form31
                     If str2 = "1" Then
                         g3.DrawString(str1, fnt, Brushes.Black, xx + c, yy) 'x
                         c = c + str1.Length * 15
-                        d += str1.ToString.Length
+                        d += str1.Length
 
                     Else
                         '分子分母の大きさを比較
-                        If str1.ToString.Length < str2.ToString.Length Then
-                            kk = (str2.ToString.Length - str1.ToString.Length) * 7
-                            g3.DrawString(str1.ToString, fnt, Brushes.Black, xx + c + 5 + kk, yy - 12)
-                            g3.DrawString(str2.ToString, fnt, Brushes.Black, xx + c + 5, 23 + yy - 12)
-                            ll = str2.ToString.Length * 13 + 5
+                        If str1.Length < str2.Length Then
+                            kk = (str2.Length - str1.Length) * 7
+                            g3.DrawString(str1, fnt, Brushes.Black, xx + c + 5 + kk, yy - 12)
+                            g3.DrawString(str2, fnt, Brushes.Black, xx + c + 5, 23 + yy - 12)
+                            ll = str2.Length * 13 + 5
                             g3.DrawLine(pen1b, xx + c + 5, 25 + yy - 12, xx + c + ll + 7, 25 + yy - 12)
                             c = c + ll + 7 + 5
-                            d += str2.ToString.Length + 1
+                            d += str2.Length + 1
                         Else
-                            kk = (str1.ToString.Length - str2.ToString.Length) * 7 '記号以外の文字
+                            kk = (str1.Length - str2.Length) * 7 '記号以外の文字
 
                             mm = xx + c + 5
                             nn = 0
@@ -476,11 +476,11 @@ Public Class Form31
                                 End If
                             End If
                             '分母
-                            g3.DrawString(str2.ToString, fnt, Brushes.Black, xx + c + 5 + kk + ory, 23 + yy - 12)
-                            ll = str1.ToString.Length * 13 + 5
+                            g3.DrawString(str2, fnt, Brushes.Black, xx + c + 5 + kk + ory, 23 + yy - 12)
+                            ll = str1.Length * 13 + 5
                             g3.DrawLine(pen1b, xx + c + 5, 25 + yy - 12, xx + c + ll + 7 + asx, 25 + yy - 12)
                             c = c + ll + 7 + 5 + asx
-                            d += str1.ToString.Length + 1
+                            d += str1.Length + 1
                         End If
                     End If
                 End If
@@ -922,20 +922,20 @@ Public Class Form31
                             If str2 = "1" Then
                                 g.DrawString(str1, fnt1, Brushes.Black, rax + rrny, rbb) 'x
                                 rrny = rrny + str1.Length * 15
-                                rra = rra + str1.ToString.Length
+                                rra = rra + str1.Length
 
                             Else
                                 '分子分母の大きさを比較
-                                If str1.ToString.Length < str2.ToString.Length Then
-                                    rbx = (str2.ToString.Length - str1.ToString.Length) * 7
-                                    g.DrawString(str1.ToString, fnt1, Brushes.Black, rax + rrny + 5 + rbx, rbb - 13)
-                                    g.DrawString(str2.ToString, fnt1, Brushes.Black, rax + rrny + 5, 23 + rbb - 12)
-                                    ll = str2.ToString.Length * 13 + 5
+                                If str1.Length < str2.Length Then
+                                    rbx = (str2.Length - str1.Length) * 7
+                                    g.DrawString(str1, fnt1, Brushes.Black, rax + rrny + 5 + rbx, rbb - 13)
+                                    g.DrawString(str2, fnt1, Brushes.Black, rax + rrny + 5, 23 + rbb - 12)
+                                    ll = str2.Length * 13 + 5
                                     g.DrawLine(pen2b, rax + rrny + 5, 25 + rbb - 12, rax + rrny + ll + 7, 25 + rbb - 12)
-                                    rra = rra + str2.ToString.Length + 1
+                                    rra = rra + str2.Length + 1
 
                                 Else
-                                    rbx = (str1.ToString.Length - str2.ToString.Length) * 7
+                                    rbx = (str1.Length - str2.Length) * 7
                                     mm = rax + rrny + 5
                                     nn = 0
                                     ory = 0
@@ -959,8 +959,8 @@ Public Class Form31
                                         g.DrawLine(pen2b, nn, rbb - 10, ry1, rbb - 10)
                                     End If
                                     '分母
-                                    g.DrawString(str2.ToString, fnt1, Brushes.Black, rax + rrny + 5 + rbx + ory, 23 + rbb - 12)
-                                    ll = str1.ToString.Length * 13 + 5
+                                    g.DrawString(str2, fnt1, Brushes.Black, rax + rrny + 5 + rbx + ory, 23 + rbb - 12)
+                                    ll = str1.Length * 13 + 5
                                     g.DrawLine(pen2b, rax + rrny + 5, 25 + rbb - 12, rax + rrny + ll + 7 + asx, 25 + rbb - 12)
                                 End If
                             End If
@@ -1211,18 +1211,18 @@ Public Class Form31
                             If str2 = "1" Then
                                 g.DrawString(str1, fnt1, Brushes.Black, rax + rrny, rbb) 'x
                                 rrny = rrny + str1.Length * 15
-                                rra = rra + str1.ToString.Length
+                                rra = rra + str1.Length
                             Else
                                 '分子分母の大きさを比較
-                                If str1.ToString.Length < str2.ToString.Length Then
-                                    rbx = (str2.ToString.Length - str1.ToString.Length) * 7
-                                    g.DrawString(str1.ToString, fnt1, Brushes.Black, rax + rrny + 5 + rbx, rbb - 13)
-                                    g.DrawString(str2.ToString, fnt1, Brushes.Black, rax + rrny + 5, 23 + rbb - 12)
-                                    ll = str2.ToString.Length * 13 + 5
+                                If str1.Length < str2.Length Then
+                                    rbx = (str2.Length - str1.Length) * 7
+                                    g.DrawString(str1, fnt1, Brushes.Black, rax + rrny + 5 + rbx, rbb - 13)
+                                    g.DrawString(str2, fnt1, Brushes.Black, rax + rrny + 5, 23 + rbb - 12)
+                                    ll = str2.Length * 13 + 5
                                     g.DrawLine(pen2b, rax + rrny + 5, 25 + rbb - 12, rax + rrny + ll + 7, 25 + rbb - 12)
-                                    rra = rra + str2.ToString.Length + 1
+                                    rra = rra + str2.Length + 1
                                 Else
-                                    rbx = (str1.ToString.Length - str2.ToString.Length) * 7
+                                    rbx = (str1.Length - str2.Length) * 7
                                     mm = rax + rrny + 5
                                     nn = 0
                                     ory = 0
@@ -1246,8 +1246,8 @@ Public Class Form31
                                         g.DrawLine(pen2b, nn, rbb - 10, ry1, rbb - 10)
                                     End If
                                     '分母
-                                    g.DrawString(str2.ToString, fnt1, Brushes.Black, rax + rrny + 5 + rbx + ory, 23 + rbb - 12)
-                                    ll = str1.ToString.Length * 13 + 5
+                                    g.DrawString(str2, fnt1, Brushes.Black, rax + rrny + 5 + rbx + ory, 23 + rbb - 12)
+                                    ll = str1.Length * 13 + 5
                                     g.DrawLine(pen2b, rax + rrny + 5, 25 + rbb - 12, rax + rrny + ll + 7 + asx, 25 + rbb - 12)
                                 End If
                             End If

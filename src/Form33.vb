@@ -194,20 +194,20 @@ Public Class Form33
                     If str2 = "1" Then
                         g3.DrawString(str1, fnt, Brushes.Black, xx + c, yy) 'x
                         c = c + str1.Length * 15
-                        d += str1.ToString.Length
+                        d += str1.Length
 
                     Else
                         '分子分母の大きさを比較
-                        If str1.ToString.Length < str2.ToString.Length Then
-                            kk = (str2.ToString.Length - str1.ToString.Length) * 7
-                            g3.DrawString(str1.ToString, fnt, Brushes.Black, xx + c + 5 + kk, yy - 12)
-                            g3.DrawString(str2.ToString, fnt, Brushes.Black, xx + c + 5, 23 + yy - 12)
-                            ll = str2.ToString.Length * 13 + 5
+                        If str1.Length < str2.Length Then
+                            kk = (str2.Length - str1.Length) * 7
+                            g3.DrawString(str1, fnt, Brushes.Black, xx + c + 5 + kk, yy - 12)
+                            g3.DrawString(str2, fnt, Brushes.Black, xx + c + 5, 23 + yy - 12)
+                            ll = str2.Length * 13 + 5
                             g3.DrawLine(pen1b, xx + c + 5, 25 + yy - 12, xx + c + ll + 7, 25 + yy - 12)
                             c = c + ll + 7 + 5
-                            d += str2.ToString.Length + 1
+                            d += str2.Length + 1
                         Else
-                            kk = (str1.ToString.Length - str2.ToString.Length) * 7 '記号以外の文字
+                            kk = (str1.Length - str2.Length) * 7 '記号以外の文字
 
                             mm = xx + c + 5
                             nn = 0
@@ -246,11 +246,11 @@ Public Class Form33
                                 End If
                             End If
                             '分母
-                            g3.DrawString(str2.ToString, fnt, Brushes.Black, xx + c + 5 + kk + ory, 23 + yy - 12)
-                            ll = str1.ToString.Length * 13 + 5
+                            g3.DrawString(str2, fnt, Brushes.Black, xx + c + 5 + kk + ory, 23 + yy - 12)
+                            ll = str1.Length * 13 + 5
                             g3.DrawLine(pen1b, xx + c + 5, 25 + yy - 12, xx + c + ll + 7 + asx, 25 + yy - 12)
                             c = c + ll + 7 + 5 + asx
-                            d += str1.ToString.Length + 1
+                            d += str1.Length + 1
                         End If
                     End If
                 End If

@@ -204,24 +204,24 @@ Public Class Form41
                 ElseIf m2 = "1" Then
                     g.DrawString(m1, fnt, Brushes.Black, xx + mx, yy)
                     mx = mx + m1.Length * 15
-                    nx = nx + m1.ToString.Length
+                    nx = nx + m1.Length
                 Else
                     ' A shorter numerator is centred over the denominator by 7 px per missing
                     ' character, half of a 14 px digit. Example: "#1/12#" shifts the 1 right by 7
                     ' px. The bar is 13 px per denominator character plus 5.
-                    If m1.ToString.Length < m2.ToString.Length Then
+                    If m1.Length < m2.Length Then
                         Dim sa As Integer
-                        sa = (m2.ToString.Length - m1.ToString.Length) * 7
+                        sa = (m2.Length - m1.Length) * 7
                         Dim l As Integer
-                        g.DrawString(m1.ToString, fnt, Brushes.Black, xx + mx + 5 + sa, yy - 12)
-                        g.DrawString(m2.ToString, fnt, Brushes.Black, xx + mx + 5, 23 + yy - 12)
-                        l = m2.ToString.Length * 13 + 5
+                        g.DrawString(m1, fnt, Brushes.Black, xx + mx + 5 + sa, yy - 12)
+                        g.DrawString(m2, fnt, Brushes.Black, xx + mx + 5, 23 + yy - 12)
+                        l = m2.Length * 13 + 5
                         g.DrawLine(pen1b, xx + mx + 5, 25 + yy - 12, xx + mx + l + 7, 25 + yy - 12)
                         mx = mx + l + 7 + 5
-                        nx = nx + m2.ToString.Length + 1
+                        nx = nx + m2.Length + 1
                     Else
                         Dim sa As Integer
-                        sa = (m1.ToString.Length - m2.ToString.Length) * 7
+                        sa = (m1.Length - m2.Length) * 7
                         Dim l As Integer
                         Dim l1 As Integer = xx + mx + 5
                         Dim n As Integer = 0
@@ -266,11 +266,11 @@ Public Class Form41
                             End If
 
                         End If
-                        g.DrawString(m2.ToString, fnt, Brushes.Black, xx + mx + 5 + sa + l4, 23 + yy - 12)
-                        l = m1.ToString.Length * 13 + 5
+                        g.DrawString(m2, fnt, Brushes.Black, xx + mx + 5 + sa + l4, 23 + yy - 12)
+                        l = m1.Length * 13 + 5
                         g.DrawLine(pen1b, xx + mx + 5, 25 + yy - 12, xx + mx + l + 7 + n, 25 + yy - 12)
                         mx = mx + l + 7 + 5 + n
-                        nx = nx + m1.ToString.Length + 1
+                        nx = nx + m1.Length + 1
                     End If
                 End If
             Else
@@ -399,21 +399,21 @@ Public Class Form41
                 ElseIf m2 = "1" Then
                     g3.DrawString(m1, fnt, Brushes.Black, xx + mx, yy)
                     mx = mx + m1.Length * 15
-                    nx = nx + m1.ToString.Length
+                    nx = nx + m1.Length
                 Else
-                    If m1.ToString.Length < m2.ToString.Length Then
+                    If m1.Length < m2.Length Then
                         Dim sa As Integer
-                        sa = (m2.ToString.Length - m1.ToString.Length) * 7
+                        sa = (m2.Length - m1.Length) * 7
                         Dim l As Integer
-                        g3.DrawString(m1.ToString, fnt, Brushes.Black, xx + mx + 5 + sa, yy - 12)
-                        g3.DrawString(m2.ToString, fnt, Brushes.Black, xx + mx + 5, 23 + yy - 12)
-                        l = m2.ToString.Length * 13 + 5
+                        g3.DrawString(m1, fnt, Brushes.Black, xx + mx + 5 + sa, yy - 12)
+                        g3.DrawString(m2, fnt, Brushes.Black, xx + mx + 5, 23 + yy - 12)
+                        l = m2.Length * 13 + 5
                         g3.DrawLine(pen1b, xx + mx + 5, 25 + yy - 12, xx + mx + l + 7, 25 + yy - 12)
                         mx = mx + l + 7 + 5
-                        nx = nx + m2.ToString.Length + 1
+                        nx = nx + m2.Length + 1
                     Else
                         Dim sa As Integer
-                        sa = (m1.ToString.Length - m2.ToString.Length) * 7
+                        sa = (m1.Length - m2.Length) * 7
                         Dim l As Integer
                         Dim l1 As Integer = xx + mx + 5
                         Dim n As Integer = 0
@@ -454,11 +454,11 @@ Public Class Form41
                             End If
 
                         End If
-                        g3.DrawString(m2.ToString, fnt, Brushes.Black, xx + mx + 5 + sa + l4, 23 + yy - 12)
-                        l = m1.ToString.Length * 13 + 5
+                        g3.DrawString(m2, fnt, Brushes.Black, xx + mx + 5 + sa + l4, 23 + yy - 12)
+                        l = m1.Length * 13 + 5
                         g3.DrawLine(pen1b, xx + mx + 5, 25 + yy - 12, xx + mx + l + 7 + n, 25 + yy - 12)
                         mx = mx + l + 7 + 5 + n
-                        nx = nx + m1.ToString.Length + 1
+                        nx = nx + m1.Length + 1
                     End If
                 End If
             Else
@@ -862,22 +862,22 @@ Public Class Form41
                         ElseIf m2 = "1" Then
                             g.DrawString(m1, fnt1, Brushes.Black, zx + sx, zy)
                             sx = sx + m1.Length * 15
-                            sy = sy + m1.ToString.Length
+                            sy = sy + m1.Length
                         Else
-                            If m1.ToString.Length < m2.ToString.Length Then
+                            If m1.Length < m2.Length Then
                                 Dim wx As Integer
-                                wx = (m2.ToString.Length - m1.ToString.Length) * 7
-                                g.DrawString(m1.ToString, fnt1, Brushes.Black, zx + sx + 5 + wx, zy - 13)
-                                g.DrawString(m2.ToString, fnt1, Brushes.Black, zx + sx + 5, 23 + zy - 12)
-                                l = m2.ToString.Length * 13 + 5
+                                wx = (m2.Length - m1.Length) * 7
+                                g.DrawString(m1, fnt1, Brushes.Black, zx + sx + 5 + wx, zy - 13)
+                                g.DrawString(m2, fnt1, Brushes.Black, zx + sx + 5, 23 + zy - 12)
+                                l = m2.Length * 13 + 5
                                 g.DrawLine(pen2b, zx + sx + 5, 25 + zy - 12, zx + sx + l + 7, 25 + zy - 12)
                                 sx = sx + l + 7 + 5
-                                sy = sy + m2.ToString.Length + 1
+                                sy = sy + m2.Length + 1
                             Else
                                 Dim wx As Integer
 
 
-                                wx = (m1.ToString.Length - m2.ToString.Length) * 7
+                                wx = (m1.Length - m2.Length) * 7
                                 Dim lx As Integer = zx + sx + 5
                                 ln = 0
                                 Dim lx2 As Integer = 0
@@ -900,8 +900,8 @@ Public Class Form41
                                     g.DrawLine(pen2b, lx2, zy - 10, lx3, zy - 10)
 
                                 End If
-                                g.DrawString(m2.ToString, fnt1, Brushes.Black, zx + sx + 5 + wx + lx4, 23 + zy - 12)
-                                l = m1.ToString.Length * 13 + 5
+                                g.DrawString(m2, fnt1, Brushes.Black, zx + sx + 5 + wx + lx4, 23 + zy - 12)
+                                l = m1.Length * 13 + 5
                                 g.DrawLine(pen2b, zx + sx + 5, 25 + zy - 12, zx + sx + l + 7 + ln, 25 + zy - 12)
 
                             End If
@@ -1156,22 +1156,22 @@ Public Class Form41
                         ElseIf m2 = "1" Then
                             g.DrawString(m1, fnt1, Brushes.Black, zx + sx, zy)
                             sx = sx + m1.Length * 15
-                            sy = sy + m1.ToString.Length
+                            sy = sy + m1.Length
                         Else
-                            If m1.ToString.Length < m2.ToString.Length Then
+                            If m1.Length < m2.Length Then
                                 Dim wx As Integer
-                                wx = (m2.ToString.Length - m1.ToString.Length) * 7
-                                g.DrawString(m1.ToString, fnt1, Brushes.Black, zx + sx + 5 + wx, zy - 13)
-                                g.DrawString(m2.ToString, fnt1, Brushes.Black, zx + sx + 5, 23 + zy - 12)
-                                l = m2.ToString.Length * 13 + 5
+                                wx = (m2.Length - m1.Length) * 7
+                                g.DrawString(m1, fnt1, Brushes.Black, zx + sx + 5 + wx, zy - 13)
+                                g.DrawString(m2, fnt1, Brushes.Black, zx + sx + 5, 23 + zy - 12)
+                                l = m2.Length * 13 + 5
                                 g.DrawLine(pen2b, zx + sx + 5, 25 + zy - 12, zx + sx + l + 7, 25 + zy - 12)
                                 sx = sx + l + 7 + 5
-                                sy = sy + m2.ToString.Length + 1
+                                sy = sy + m2.Length + 1
                             Else
                                 Dim wx As Integer
 
 
-                                wx = (m1.ToString.Length - m2.ToString.Length) * 7
+                                wx = (m1.Length - m2.Length) * 7
                                 Dim lx As Integer = zx + sx + 5
                                 ln = 0
                                 Dim lx2 As Integer = 0
@@ -1194,8 +1194,8 @@ Public Class Form41
                                     g.DrawLine(pen2b, lx2, zy - 10, lx3, zy - 10)
 
                                 End If
-                                g.DrawString(m2.ToString, fnt1, Brushes.Black, zx + sx + 5 + wx + lx4, 23 + zy - 12)
-                                l = m1.ToString.Length * 13 + 5
+                                g.DrawString(m2, fnt1, Brushes.Black, zx + sx + 5 + wx + lx4, 23 + zy - 12)
+                                l = m1.Length * 13 + 5
                                 g.DrawLine(pen2b, zx + sx + 5, 25 + zy - 12, zx + sx + l + 7 + ln, 25 + zy - 12)
 
                             End If

@@ -193,21 +193,21 @@ Public Class Form43
                 ElseIf m2 = "1" Then
                     g3.DrawString(m1, fnt, Brushes.Black, xx + mx, yy)
                     mx = mx + m1.Length * 15
-                    nx = nx + m1.ToString.Length
+                    nx = nx + m1.Length
                 Else
-                    If m1.ToString.Length < m2.ToString.Length Then
+                    If m1.Length < m2.Length Then
                         Dim sa As Integer
-                        sa = (m2.ToString.Length - m1.ToString.Length) * 7
+                        sa = (m2.Length - m1.Length) * 7
                         Dim l As Integer
-                        g3.DrawString(m1.ToString, fnt, Brushes.Black, xx + mx + 5 + sa, yy - 12)
-                        g3.DrawString(m2.ToString, fnt, Brushes.Black, xx + mx + 5, 23 + yy - 12)
-                        l = m2.ToString.Length * 13 + 5
+                        g3.DrawString(m1, fnt, Brushes.Black, xx + mx + 5 + sa, yy - 12)
+                        g3.DrawString(m2, fnt, Brushes.Black, xx + mx + 5, 23 + yy - 12)
+                        l = m2.Length * 13 + 5
                         g3.DrawLine(pen1b, xx + mx + 5, 25 + yy - 12, xx + mx + l + 7, 25 + yy - 12)
                         mx = mx + l + 7 + 5
-                        nx = nx + m2.ToString.Length + 1
+                        nx = nx + m2.Length + 1
                     Else
                         Dim sa As Integer
-                        sa = (m1.ToString.Length - m2.ToString.Length) * 7
+                        sa = (m1.Length - m2.Length) * 7
                         Dim l As Integer
                         Dim l1 As Integer = xx + mx + 5
                         Dim n As Integer = 0
@@ -248,11 +248,11 @@ Public Class Form43
                             End If
 
                         End If
-                        g3.DrawString(m2.ToString, fnt, Brushes.Black, xx + mx + 5 + sa + l4, 23 + yy - 12)
-                        l = m1.ToString.Length * 13 + 5
+                        g3.DrawString(m2, fnt, Brushes.Black, xx + mx + 5 + sa + l4, 23 + yy - 12)
+                        l = m1.Length * 13 + 5
                         g3.DrawLine(pen1b, xx + mx + 5, 25 + yy - 12, xx + mx + l + 7 + n, 25 + yy - 12)
                         mx = mx + l + 7 + 5 + n
-                        nx = nx + m1.ToString.Length + 1
+                        nx = nx + m1.Length + 1
                     End If
                 End If
             Else

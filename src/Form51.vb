@@ -208,22 +208,22 @@ Public Class Form51
                 ElseIf ma = "1" Then
                     g.DrawString(syo, fnt, Brushes.Black, xx + xs, yy)
                     xs = xs + syo.Length * 15
-                    ss = ss + syo.ToString.Length
+                    ss = ss + syo.Length
                 Else
                     ' A shorter numerator is centred by 7 px, half a 14-px digit, per missing
                     ' digit. For "#3/16#" the offset is 7 and the bar width cc = 2·13+5 = 31, so
                     ' the bar spans 5 to 38 px past xs and the cursor advances 43 px.
-                    If syo.ToString.Length < ma.ToString.Length Then
-                        ofs = (ma.ToString.Length - syo.ToString.Length) * 7
-                        g.DrawString(syo.ToString, fnt, Brushes.Black, xx + xs + 5 + ofs, yy - 12)
-                        g.DrawString(ma.ToString, fnt, Brushes.Black, xx + xs + 5, 23 + yy - 12)
+                    If syo.Length < ma.Length Then
+                        ofs = (ma.Length - syo.Length) * 7
+                        g.DrawString(syo, fnt, Brushes.Black, xx + xs + 5 + ofs, yy - 12)
+                        g.DrawString(ma, fnt, Brushes.Black, xx + xs + 5, 23 + yy - 12)
 
-                        cc = ma.ToString.Length * 13 + 5
+                        cc = ma.Length * 13 + 5
                         g.DrawLine(pen1b, xx + xs + 5, 25 + yy - 12, xx + xs + cc + 7, 25 + yy - 12)
                         xs = xs + cc + 7 + 5
-                        ss = ss + ma.ToString.Length + 1
+                        ss = ss + ma.Length + 1
                     Else
-                        ofs = (syo.ToString.Length - ma.ToString.Length) * 7
+                        ofs = (syo.Length - ma.Length) * 7
                         lr = xx + xs + 5
                         lrr = 0
                         ss2 = 0
@@ -269,14 +269,14 @@ Public Class Form51
                         End If
 
 
-                        g.DrawString(ma.ToString, fnt, Brushes.Black, xx + xs + 5 + ofs + cc, 23 + yy - 12)
+                        g.DrawString(ma, fnt, Brushes.Black, xx + xs + 5 + ofs + cc, 23 + yy - 12)
 
-                        cc = syo.ToString.Length * 13 + 5
+                        cc = syo.Length * 13 + 5
 
 
                         g.DrawLine(pen1b, xx + xs + 5, 25 + yy - 12, xx + xs + cc + 7 + lrr, 25 + yy - 12)
                         xs = xs + cc + 7 + 5 + lrr
-                        ss = ss + syo.ToString.Length + 1
+                        ss = ss + syo.Length + 1
                     End If
                 End If
             Else
@@ -406,18 +406,18 @@ Public Class Form51
                 ElseIf ma = "1" Then
                     g3.DrawString(syo, fnt, Brushes.Black, xx + xs, yy)
                     xs = xs + syo.Length * 15
-                    ss = ss + syo.ToString.Length
+                    ss = ss + syo.Length
                 Else
-                    If syo.ToString.Length < ma.ToString.Length Then
-                        ofs = (ma.ToString.Length - syo.ToString.Length) * 7
-                        g3.DrawString(syo.ToString, fnt, Brushes.Black, xx + xs + 5 + ofs, yy - 12)
-                        g3.DrawString(ma.ToString, fnt, Brushes.Black, xx + xs + 5, 23 + yy - 12)
-                        cc = ma.ToString.Length * 13 + 5
+                    If syo.Length < ma.Length Then
+                        ofs = (ma.Length - syo.Length) * 7
+                        g3.DrawString(syo, fnt, Brushes.Black, xx + xs + 5 + ofs, yy - 12)
+                        g3.DrawString(ma, fnt, Brushes.Black, xx + xs + 5, 23 + yy - 12)
+                        cc = ma.Length * 13 + 5
                         g3.DrawLine(pen1b, xx + xs + 5, 25 + yy - 12, xx + xs + cc + 7, 25 + yy - 12)
                         xs = xs + cc + 7 + 5
-                        ss = ss + ma.ToString.Length + 1
+                        ss = ss + ma.Length + 1
                     Else
-                        ofs = (syo.ToString.Length - ma.ToString.Length) * 7
+                        ofs = (syo.Length - ma.Length) * 7
                         lr = xx + xs + 5
                         lrr = 0
                         ss2 = 0
@@ -455,11 +455,11 @@ Public Class Form51
                                 g3.DrawLine(pen1b, ss2, yy - 11, ss4, yy - 11)
                             End If
                         End If
-                        g3.DrawString(ma.ToString, fnt, Brushes.Black, xx + xs + 5 + ofs + cc, 23 + yy - 12)
-                        cc = syo.ToString.Length * 13 + 5
+                        g3.DrawString(ma, fnt, Brushes.Black, xx + xs + 5 + ofs + cc, 23 + yy - 12)
+                        cc = syo.Length * 13 + 5
                         g3.DrawLine(pen1b, xx + xs + 5, 25 + yy - 12, xx + xs + cc + 7 + lrr, 25 + yy - 12)
                         xs = xs + cc + 7 + 5 + lrr
-                        ss = ss + syo.ToString.Length + 1
+                        ss = ss + syo.Length + 1
                     End If
                 End If
             Else
@@ -822,19 +822,19 @@ Public Class Form51
                         ElseIf ma = "1" Then
                             g.DrawString(syo, fnt1, Brushes.Black, tx + seil2, ty)
                             seil2 = seil2 + syo.Length * 15
-                            seil3 = seil3 + syo.ToString.Length
+                            seil3 = seil3 + syo.Length
                         Else
-                            If syo.ToString.Length < ma.ToString.Length Then
-                                seil4 = (ma.ToString.Length - syo.ToString.Length) * 7
-                                g.DrawString(syo.ToString, fnt1, Brushes.Black, tx + seil2 + 5 + seil4, ty - 13)
-                                g.DrawString(ma.ToString, fnt1, Brushes.Black, tx + seil2 + 5, 23 + ty - 12)
-                                seil5 = ma.ToString.Length * 13 + 5
+                            If syo.Length < ma.Length Then
+                                seil4 = (ma.Length - syo.Length) * 7
+                                g.DrawString(syo, fnt1, Brushes.Black, tx + seil2 + 5 + seil4, ty - 13)
+                                g.DrawString(ma, fnt1, Brushes.Black, tx + seil2 + 5, 23 + ty - 12)
+                                seil5 = ma.Length * 13 + 5
                                 g.DrawLine(pen2b, tx + seil2 + 5, 25 + ty - 12, tx + seil2 + seil5 + 7, 25 + ty - 12)
 
                                 seil2 = seil2 + seil5 + 7 + 5
-                                seil3 = seil3 + ma.ToString.Length + 1
+                                seil3 = seil3 + ma.Length + 1
                             Else
-                                seil4 = (syo.ToString.Length - ma.ToString.Length) * 7
+                                seil4 = (syo.Length - ma.Length) * 7
                                 seil5 = tx + seil2 + 5
                                 seil6 = 0
                                 seil7 = 0
@@ -857,8 +857,8 @@ Public Class Form51
                                     seil9 = seil5 + 5
                                     g.DrawLine(pen2b, seil7, ty - 10, seil9, ty - 10)
                                 End If
-                                g.DrawString(ma.ToString, fnt1, Brushes.Black, tx + seil2 + 5 + seil4 + seil8, 23 + ty - 12)
-                                seil5 = syo.ToString.Length * 13 + 5
+                                g.DrawString(ma, fnt1, Brushes.Black, tx + seil2 + 5 + seil4 + seil8, 23 + ty - 12)
+                                seil5 = syo.Length * 13 + 5
                                 g.DrawLine(pen2b, tx + seil2 + 5, 25 + ty - 12, tx + seil2 + seil5 + 7 + seil6, 25 + ty - 12)
                             End If
                         End If
@@ -1085,19 +1085,19 @@ Public Class Form51
                         ElseIf ma = "1" Then
                             g.DrawString(syo, fnt1, Brushes.Black, tx + seil2, ty)
                             seil2 = seil2 + syo.Length * 15
-                            seil3 = seil3 + syo.ToString.Length
+                            seil3 = seil3 + syo.Length
                         Else
-                            If syo.ToString.Length < ma.ToString.Length Then
-                                seil4 = (ma.ToString.Length - syo.ToString.Length) * 7
-                                g.DrawString(syo.ToString, fnt1, Brushes.Black, tx + seil2 + 5 + seil4, ty - 13)
-                                g.DrawString(ma.ToString, fnt1, Brushes.Black, tx + seil2 + 5, 23 + ty - 12)
-                                seil5 = ma.ToString.Length * 13 + 5
+                            If syo.Length < ma.Length Then
+                                seil4 = (ma.Length - syo.Length) * 7
+                                g.DrawString(syo, fnt1, Brushes.Black, tx + seil2 + 5 + seil4, ty - 13)
+                                g.DrawString(ma, fnt1, Brushes.Black, tx + seil2 + 5, 23 + ty - 12)
+                                seil5 = ma.Length * 13 + 5
                                 g.DrawLine(pen2b, tx + seil2 + 5, 25 + ty - 12, tx + seil2 + seil5 + 7, 25 + ty - 12)
 
                                 seil2 = seil2 + seil5 + 7 + 5
-                                seil3 = seil3 + ma.ToString.Length + 1
+                                seil3 = seil3 + ma.Length + 1
                             Else
-                                seil4 = (syo.ToString.Length - ma.ToString.Length) * 7
+                                seil4 = (syo.Length - ma.Length) * 7
                                 seil5 = tx + seil2 + 5
                                 seil6 = 0
                                 seil7 = 0
@@ -1120,8 +1120,8 @@ Public Class Form51
                                     seil9 = seil5 + 5
                                     g.DrawLine(pen2b, seil7, ty - 10, seil9, ty - 10)
                                 End If
-                                g.DrawString(ma.ToString, fnt1, Brushes.Black, tx + seil2 + 5 + seil4 + seil8, 23 + ty - 12)
-                                seil5 = syo.ToString.Length * 13 + 5
+                                g.DrawString(ma, fnt1, Brushes.Black, tx + seil2 + 5 + seil4 + seil8, 23 + ty - 12)
+                                seil5 = syo.Length * 13 + 5
                                 g.DrawLine(pen2b, tx + seil2 + 5, 25 + ty - 12, tx + seil2 + seil5 + 7 + seil6, 25 + ty - 12)
                             End If
                         End If

@@ -258,17 +258,17 @@ Public Class Form53
                 ElseIf sita = "1" Then
                     g.DrawString(ue, fnt, Brushes.Black, xx + moji, yy)
                     moji = moji + ue.Length * 15
-                    ato = ato + ue.ToString.Length
-                ElseIf ue.ToString.Length < sita.ToString.Length Then
-                    y1 = (sita.ToString.Length - ue.ToString.Length) * 7
-                    g.DrawString(ue.ToString, fnt, Brushes.Black, xx + moji + 5 + y1, yy - 12)
-                    g.DrawString(sita.ToString, fnt, Brushes.Black, xx + moji + 5, 23 + yy - 12)
-                    y2 = sita.ToString.Length * 13 + 5
+                    ato = ato + ue.Length
+                ElseIf ue.Length < sita.Length Then
+                    y1 = (sita.Length - ue.Length) * 7
+                    g.DrawString(ue, fnt, Brushes.Black, xx + moji + 5 + y1, yy - 12)
+                    g.DrawString(sita, fnt, Brushes.Black, xx + moji + 5, 23 + yy - 12)
+                    y2 = sita.Length * 13 + 5
                     g.DrawLine(pen1b, xx + moji + 5, 25 + yy - 12, xx + moji + y2 + 7, 25 + yy - 12)
                     moji = moji + y2 + 7 + 5
-                    ato = ato + sita.ToString.Length + 1
+                    ato = ato + sita.Length + 1
                 Else
-                    y1 = (ue.ToString.Length - sita.ToString.Length) * 7
+                    y1 = (ue.Length - sita.Length) * 7
                     x3 = xx + moji + 5
                     x1 = 0
                     x4 = 0
@@ -311,11 +311,11 @@ Public Class Form53
                     End If
                     ' When the numerator holds a root, ueue shifts the denominator right by 2 px
                     ' and x1 lengthens the bar by 6 px.
-                    g.DrawString(sita.ToString, fnt, Brushes.Black, xx + moji + 5 + y1 + ueue, 23 + yy - 12)
-                    y2 = ue.ToString.Length * 13 + 5
+                    g.DrawString(sita, fnt, Brushes.Black, xx + moji + 5 + y1 + ueue, 23 + yy - 12)
+                    y2 = ue.Length * 13 + 5
                     g.DrawLine(pen1b, xx + moji + 5, 25 + yy - 12, xx + moji + y2 + 7 + x1, 25 + yy - 12)
                     moji = moji + y2 + 7 + 5 + x1
-                    ato = ato + ue.ToString.Length + 1
+                    ato = ato + ue.Length + 1
                 End If
 
             Else
@@ -462,17 +462,17 @@ Public Class Form53
                 ElseIf sita = "1" Then
                     g3.DrawString(ue, fnt, Brushes.Black, xx + moji, yy)
                     moji = moji + ue.Length * 15
-                    ato = ato + ue.ToString.Length
-                ElseIf ue.ToString.Length < sita.ToString.Length Then
-                    y1 = (sita.ToString.Length - ue.ToString.Length) * 7
-                    g3.DrawString(ue.ToString, fnt, Brushes.Black, xx + moji + 5 + y1, yy - 12)
-                    g3.DrawString(sita.ToString, fnt, Brushes.Black, xx + moji + 5, 23 + yy - 12)
-                    y2 = sita.ToString.Length * 13 + 5
+                    ato = ato + ue.Length
+                ElseIf ue.Length < sita.Length Then
+                    y1 = (sita.Length - ue.Length) * 7
+                    g3.DrawString(ue, fnt, Brushes.Black, xx + moji + 5 + y1, yy - 12)
+                    g3.DrawString(sita, fnt, Brushes.Black, xx + moji + 5, 23 + yy - 12)
+                    y2 = sita.Length * 13 + 5
                     g3.DrawLine(pen1b, xx + moji + 5, 25 + yy - 12, xx + moji + y2 + 7, 25 + yy - 12)
                     moji = moji + y2 + 7 + 5
-                    ato = ato + sita.ToString.Length + 1
+                    ato = ato + sita.Length + 1
                 Else
-                    y1 = (ue.ToString.Length - sita.ToString.Length) * 7
+                    y1 = (ue.Length - sita.Length) * 7
                     x3 = xx + moji + 5
                     x1 = 0
                     x4 = 0
@@ -510,11 +510,11 @@ Public Class Form53
                             g3.DrawLine(pen1b, x4, yy - 11, y3, yy - 11)
                         End If
                     End If
-                    g3.DrawString(sita.ToString, fnt, Brushes.Black, xx + moji + 5 + y1 + ueue, 23 + yy - 12)
-                    y2 = ue.ToString.Length * 13 + 5
+                    g3.DrawString(sita, fnt, Brushes.Black, xx + moji + 5 + y1 + ueue, 23 + yy - 12)
+                    y2 = ue.Length * 13 + 5
                     g3.DrawLine(pen1b, xx + moji + 5, 25 + yy - 12, xx + moji + y2 + 7 + x1, 25 + yy - 12)
                     moji = moji + y2 + 7 + 5 + x1
-                    ato = ato + ue.ToString.Length + 1
+                    ato = ato + ue.Length + 1
                 End If
 
             Else

@@ -227,20 +227,20 @@ Public Class Form61
                 ElseIf me2 = "1" Then
                     g.DrawString(me1, fnt, Brushes.Black, xx + mx, yy)
                     mx += me1.Length * 15
-                    xl += me1.ToString.Length
+                    xl += me1.Length
                 Else
                     ' The shorter of numerator and denominator is moved right 7 px per missing
                     ' character so it sits centred on the bar; in "#3/16#" the 3 moves 7 px.
-                    If me1.ToString.Length < me2.ToString.Length Then
-                        sx = (me2.ToString.Length - me1.ToString.Length) * 7
-                        g.DrawString(me1.ToString(), fnt, Brushes.Black, xx + mx + 5 + sx, yy - 12)
-                        g.DrawString(me2.ToString(), fnt, Brushes.Black, xx + mx + 5, 23 + yy - 12)
-                        kx = me2.ToString.Length * 13 + 5
+                    If me1.Length < me2.Length Then
+                        sx = (me2.Length - me1.Length) * 7
+                        g.DrawString(me1, fnt, Brushes.Black, xx + mx + 5 + sx, yy - 12)
+                        g.DrawString(me2, fnt, Brushes.Black, xx + mx + 5, 23 + yy - 12)
+                        kx = me2.Length * 13 + 5
                         g.DrawLine(pen1b, xx + mx + 5, 25 + yy - 12, xx + mx + kx + 7, 25 + yy - 12)
                         mx += kx + 7 + 5
-                        xl += me2.ToString.Length + 1
+                        xl += me2.Length + 1
                     Else
-                        sx = (me1.ToString.Length - me2.ToString.Length) * 7
+                        sx = (me1.Length - me2.Length) * 7
                         gas = xx + mx + 5
                         gk = 0
                         ga = 0
@@ -282,11 +282,11 @@ Public Class Form61
                                 g.DrawLine(pen1b, ga, yy - 12 + 1, ox, yy - 12 + 1)
                             End If
                         End If
-                        g.DrawString(me2.ToString(), fnt, Brushes.Black, xx + mx + 5 + sx + kx, 23 + yy - 12)
-                        kx = me1.ToString.Length * 13 + 5
+                        g.DrawString(me2, fnt, Brushes.Black, xx + mx + 5 + sx + kx, 23 + yy - 12)
+                        kx = me1.Length * 13 + 5
                         g.DrawLine(pen1b, xx + mx + 5, 25 + yy - 12, xx + mx + kx + 7 + gk, 25 + yy - 12)
                         mx += kx + 7 + 5 + gk
-                        xl += me1.ToString.Length + 1
+                        xl += me1.Length + 1
                     End If
                 End If
 
@@ -427,18 +427,18 @@ Public Class Form61
                 ElseIf me2 = "1" Then
                     g3.DrawString(me1, fnt, Brushes.Black, xx + mx, yy)
                     mx += me1.Length * 15
-                    xl += me1.ToString.Length
+                    xl += me1.Length
                 Else
-                    If me1.ToString.Length < me2.ToString.Length Then
-                        sx = (me2.ToString.Length - me1.ToString.Length) * 7
-                        g3.DrawString(me1.ToString(), fnt, Brushes.Black, xx + mx + 5 + sx, yy - 12)
-                        g3.DrawString(me2.ToString(), fnt, Brushes.Black, xx + mx + 5, 23 + yy - 12)
-                        kx = me2.ToString.Length * 13 + 5
+                    If me1.Length < me2.Length Then
+                        sx = (me2.Length - me1.Length) * 7
+                        g3.DrawString(me1, fnt, Brushes.Black, xx + mx + 5 + sx, yy - 12)
+                        g3.DrawString(me2, fnt, Brushes.Black, xx + mx + 5, 23 + yy - 12)
+                        kx = me2.Length * 13 + 5
                         g3.DrawLine(pen1b, xx + mx + 5, 25 + yy - 12, xx + mx + kx + 7, 25 + yy - 12)
                         mx += kx + 7 + 5
-                        xl += me2.ToString.Length + 1
+                        xl += me2.Length + 1
                     Else
-                        sx = (me1.ToString.Length - me2.ToString.Length) * 7
+                        sx = (me1.Length - me2.Length) * 7
                         gas = xx + mx + 5
                         gk = 0
                         ga = 0
@@ -474,11 +474,11 @@ Public Class Form61
                                 g3.DrawLine(pen1b, ga, yy - 12 + 1, ox, yy - 12 + 1)
                             End If
                         End If
-                        g3.DrawString(me2.ToString(), fnt, Brushes.Black, xx + mx + 5 + sx + kx, 23 + yy - 12)
-                        kx = me1.ToString.Length * 13 + 5
+                        g3.DrawString(me2, fnt, Brushes.Black, xx + mx + 5 + sx + kx, 23 + yy - 12)
+                        kx = me1.Length * 13 + 5
                         g3.DrawLine(pen1b, xx + mx + 5, 25 + yy - 12, xx + mx + kx + 7 + gk, 25 + yy - 12)
                         mx += kx + 7 + 5 + gk
-                        xl += me1.ToString.Length + 1
+                        xl += me1.Length + 1
                     End If
                 End If
 
@@ -848,18 +848,18 @@ Public Class Form61
                         ElseIf me2 = "1" Then
                             g.DrawString(me1, fnt1, Brushes.Black, fx0 + fmx, fy0)
                             fmx += me1.Length * 15
-                            fxl += me1.ToString.Length
+                            fxl += me1.Length
                         Else
-                            If me1.ToString.Length < me2.ToString.Length Then
-                                fsx = (me2.ToString.Length - me1.ToString.Length) * 7
-                                g.DrawString(me1.ToString(), fnt1, Brushes.Black, fx0 + fmx + 5 + fsx, fy0 - 13)
-                                g.DrawString(me2.ToString(), fnt1, Brushes.Black, fx0 + fmx + 5, 23 + fy0 - 12)
-                                fkx = me2.ToString.Length * 13 + 5
+                            If me1.Length < me2.Length Then
+                                fsx = (me2.Length - me1.Length) * 7
+                                g.DrawString(me1, fnt1, Brushes.Black, fx0 + fmx + 5 + fsx, fy0 - 13)
+                                g.DrawString(me2, fnt1, Brushes.Black, fx0 + fmx + 5, 23 + fy0 - 12)
+                                fkx = me2.Length * 13 + 5
                                 g.DrawLine(pen2b, fx0 + fmx + 5, 25 + fy0 - 12, fx0 + fmx + fkx + 7, 25 + fy0 - 12)
                                 fmx += fkx + 7 + 5
-                                fxl += me2.ToString.Length + 1
+                                fxl += me2.Length + 1
                             Else
-                                fsx = (me1.ToString.Length - me2.ToString.Length) * 7
+                                fsx = (me1.Length - me2.Length) * 7
                                 fgx = fx0 + fmx + 5
                                 fgb = 0
                                 fga = 0
@@ -882,8 +882,8 @@ Public Class Form61
                                     fox = fgx + 5
                                     g.DrawLine(pen2b, fga, fy0 - 10, fox, fy0 - 10)
                                 End If
-                                g.DrawString(me2.ToString(), fnt1, Brushes.Black, fx0 + fmx + 5 + fsx + fq, 23 + fy0 - 12)
-                                fkx = me1.ToString.Length * 13 + 5
+                                g.DrawString(me2, fnt1, Brushes.Black, fx0 + fmx + 5 + fsx + fq, 23 + fy0 - 12)
+                                fkx = me1.Length * 13 + 5
                                 g.DrawLine(pen2b, fx0 + fmx + 5, 25 + fy0 - 12, fx0 + fmx + fkx + 7 + fgb, 25 + fy0 - 12)
                             End If
                         End If
@@ -1109,18 +1109,18 @@ Public Class Form61
                         ElseIf me2 = "1" Then
                             g.DrawString(me1, fnt1, Brushes.Black, fx0 + fmx, fy0)
                             fmx += me1.Length * 15
-                            fxl += me1.ToString.Length
+                            fxl += me1.Length
                         Else
-                            If me1.ToString.Length < me2.ToString.Length Then
-                                fsx = (me2.ToString.Length - me1.ToString.Length) * 7
-                                g.DrawString(me1.ToString(), fnt1, Brushes.Black, fx0 + fmx + 5 + fsx, fy0 - 13)
-                                g.DrawString(me2.ToString(), fnt1, Brushes.Black, fx0 + fmx + 5, 23 + fy0 - 12)
-                                fkx = me2.ToString.Length * 13 + 5
+                            If me1.Length < me2.Length Then
+                                fsx = (me2.Length - me1.Length) * 7
+                                g.DrawString(me1, fnt1, Brushes.Black, fx0 + fmx + 5 + fsx, fy0 - 13)
+                                g.DrawString(me2, fnt1, Brushes.Black, fx0 + fmx + 5, 23 + fy0 - 12)
+                                fkx = me2.Length * 13 + 5
                                 g.DrawLine(pen2b, fx0 + fmx + 5, 25 + fy0 - 12, fx0 + fmx + fkx + 7, 25 + fy0 - 12)
                                 fmx += fkx + 7 + 5
-                                fxl += me2.ToString.Length + 1
+                                fxl += me2.Length + 1
                             Else
-                                fsx = (me1.ToString.Length - me2.ToString.Length) * 7
+                                fsx = (me1.Length - me2.Length) * 7
                                 fgx = fx0 + fmx + 5
                                 fgb = 0
                                 fga = 0
@@ -1142,8 +1142,8 @@ Public Class Form61
                                     fox = fgx + 5
                                     g.DrawLine(pen2b, fga, fy0 - 10, fox, fy0 - 10)
                                 End If
-                                g.DrawString(me2.ToString(), fnt1, Brushes.Black, fx0 + fmx + 5 + fsx + fq, 23 + fy0 - 12)
-                                fkx = me1.ToString.Length * 13 + 5
+                                g.DrawString(me2, fnt1, Brushes.Black, fx0 + fmx + 5 + fsx + fq, 23 + fy0 - 12)
+                                fkx = me1.Length * 13 + 5
                                 g.DrawLine(pen2b, fx0 + fmx + 5, 25 + fy0 - 12, fx0 + fmx + fkx + 7 + fgb, 25 + fy0 - 12)
                             End If
                         End If

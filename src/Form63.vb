@@ -239,21 +239,21 @@ Public Class Form63
                     If cd = "1" Then '分母が1の場合
                         g.DrawString(bc, fnt, Brushes.Black, xx + i, yy)
                         i += bc.Length * 15
-                        j += bc.ToString.Length
+                        j += bc.Length
                     Else
                         Dim bc2, kyori, kyori2, kyori3, kyori4, kyori5, kyori6, kyori7 As Integer
-                        If bc.ToString.Length < cd.ToString.Length Then '分子の文字数（半角）が分母より短い場合
+                        If bc.Length < cd.Length Then '分子の文字数（半角）が分母より短い場合
                             ' Example bc "1", cd "12": the numerator moves 7 px right to centre
                             ' it, the bar is 2*13+5 = 31 px, and i advances 31+12 = 43.
-                            bc2 = (cd.ToString.Length - bc.ToString.Length) * 7 '（分母の文字数-分子の文字数）*7を求める
-                            g.DrawString(bc.ToString, fnt, Brushes.Black, xx + i + 5 + bc2, yy - 12)
-                            g.DrawString(cd.ToString, fnt, Brushes.Black, xx + i + 5, 23 + yy - 12)
-                            kyori = cd.ToString.Length * 13 + 5
+                            bc2 = (cd.Length - bc.Length) * 7 '（分母の文字数-分子の文字数）*7を求める
+                            g.DrawString(bc, fnt, Brushes.Black, xx + i + 5 + bc2, yy - 12)
+                            g.DrawString(cd, fnt, Brushes.Black, xx + i + 5, 23 + yy - 12)
+                            kyori = cd.Length * 13 + 5
                             g.DrawLine(pen1b, xx + i + 5, 25 + yy - 12, xx + i + kyori + 7, 25 + yy - 12)
                             i += kyori + 7 + 5
-                            j += cd.ToString.Length + 1
+                            j += cd.Length + 1
                         Else '分子の文字数（半角）が分母以上の場合
-                            bc2 = (bc.ToString.Length - cd.ToString.Length) * 7 '（分子の文字数-分母の文字数）*7を求める
+                            bc2 = (bc.Length - cd.Length) * 7 '（分子の文字数-分母の文字数）*7を求める
                             kyori2 = xx + i + 5
                             kyori3 = 0
                             kyori4 = 0
@@ -298,11 +298,11 @@ Public Class Form63
                                 End If
                             End If
 
-                            g.DrawString(cd.ToString, fnt, Brushes.Black, xx + i + 5 + bc2 + kyori6, 23 + yy - 12)
-                            kyori = bc.ToString.Length * 13 + 5
+                            g.DrawString(cd, fnt, Brushes.Black, xx + i + 5 + bc2 + kyori6, 23 + yy - 12)
+                            kyori = bc.Length * 13 + 5
                             g.DrawLine(pen1b, xx + i + 5, 25 + yy - 12, xx + i + kyori + 7 + kyori3, 25 + yy - 12)
                             i += kyori + 7 + 5 + kyori3
-                            j += bc.ToString.Length + 1
+                            j += bc.Length + 1
                         End If
                     End If
                 End If
@@ -445,19 +445,19 @@ Public Class Form63
                     If cd = "1" Then '分母が1の場合
                         g3.DrawString(bc, fnt, Brushes.Black, xx + i, yy)
                         i += bc.Length * 15
-                        j += bc.ToString.Length
+                        j += bc.Length
                     Else
                         Dim bc2, kyori, kyori2, kyori3, kyori4, kyori5, kyori6, kyori7 As Integer
-                        If bc.ToString.Length < cd.ToString.Length Then '分子の文字数（半角）が分母より短い場合
-                            bc2 = (cd.ToString.Length - bc.ToString.Length) * 7 '（分母の文字数-分子の文字数）*7を求める
-                            g3.DrawString(bc.ToString, fnt, Brushes.Black, xx + i + 5 + bc2, yy - 12)
-                            g3.DrawString(cd.ToString, fnt, Brushes.Black, xx + i + 5, 23 + yy - 12)
-                            kyori = cd.ToString.Length * 13 + 5
+                        If bc.Length < cd.Length Then '分子の文字数（半角）が分母より短い場合
+                            bc2 = (cd.Length - bc.Length) * 7 '（分母の文字数-分子の文字数）*7を求める
+                            g3.DrawString(bc, fnt, Brushes.Black, xx + i + 5 + bc2, yy - 12)
+                            g3.DrawString(cd, fnt, Brushes.Black, xx + i + 5, 23 + yy - 12)
+                            kyori = cd.Length * 13 + 5
                             g3.DrawLine(pen1b, xx + i + 5, 25 + yy - 12, xx + i + kyori + 7, 25 + yy - 12)
                             i += kyori + 7 + 5
-                            j += cd.ToString.Length + 1
+                            j += cd.Length + 1
                         Else '分子の文字数（半角）が分母以上の場合
-                            bc2 = (bc.ToString.Length - cd.ToString.Length) * 7 '（分子の文字数-分母の文字数）*7を求める
+                            bc2 = (bc.Length - cd.Length) * 7 '（分子の文字数-分母の文字数）*7を求める
                             kyori2 = xx + i + 5
                             kyori3 = 0
                             kyori4 = 0
@@ -497,11 +497,11 @@ Public Class Form63
                                 End If
                             End If
 
-                            g3.DrawString(cd.ToString, fnt, Brushes.Black, xx + i + 5 + bc2 + kyori6, 23 + yy - 12)
-                            kyori = bc.ToString.Length * 13 + 5
+                            g3.DrawString(cd, fnt, Brushes.Black, xx + i + 5 + bc2 + kyori6, 23 + yy - 12)
+                            kyori = bc.Length * 13 + 5
                             g3.DrawLine(pen1b, xx + i + 5, 25 + yy - 12, xx + i + kyori + 7 + kyori3, 25 + yy - 12)
                             i += kyori + 7 + 5 + kyori3
-                            j += bc.ToString.Length + 1
+                            j += bc.Length + 1
                         End If
                     End If
                 End If
