@@ -724,93 +724,93 @@ Public Class Form21
     ''' Measures A to B and can draw a dashed eight-point curve between them with a label. bai is
     ''' pixels per unit. syurui 1 bows the curve to one side and any other value to the other side.
     ''' sen appends "cm". With write False nothing is drawn, but the value is still returned. modori
-    ''' 0 and 1 return rentyoku / bai; modori 2 and 3 return the rounded pixel length. modori 1 and
+    ''' 0 and 1 return kyori / bai; modori 2 and 3 return the rounded pixel length. modori 1 and
     ''' 3 label the measured length, while 0 and 2 label sh (modori 2 also lays out #a/b#
     ''' fractions). bai must not be zero for modori 0 and 1, because the infinite quotient cannot
     ''' convert to Integer.
     ''' </summary>
     Function Senatai(ax As Integer, ay As Integer, bx As Integer, by As Integer, bai As Integer, syurui As Integer, sh As String, sen As Boolean, modori As Integer, write As Boolean) As Integer
-        Dim wax As Integer = (ax + bx) / 2
-        Dim way As Integer = (ay + by) / 2
+        Dim hei As Integer = (ax + bx) / 2
+        Dim tate As Integer = (ay + by) / 2
         ' npen is a shared field, so the dash pattern set here applies to every later use of it.
         npen.DashPattern = New Single() {4, 4, 4, 4}
-        Dim dointen As Single = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
-        ' rentyoku is an Integer, so the length is rounded to whole pixels before any division by
+        Dim bb As Single = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        ' kyori is an Integer, so the length is rounded to whole pixels before any division by
         ' bai. Example: A(300,150) to B(100,480) is 385.9 px, stored as 386. With bai 25, modori 1
         ' returns 386 / 25 = 15.44, stored as 15.
-        Dim rentyoku As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim tti As Integer = rentyoku / 7
-        Dim tti2 As Integer = rentyoku * 2 / 7
-        Dim tti3 As Integer = rentyoku * 3 / 7
-        ' ka falls as the segment grows, so the bow keeps about the same height. At 400 px, ka =
+        Dim kyori As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
+        ' kaku falls as the segment grows, so the bow keeps about the same height. At 400 px, kaku =
         ' atan(80/400) = 11.3°, and the middle control points sit 171 × sin 11.3° ≈ 34 px off the
         ' line.
-        Dim ka As Single = Math.Abs(Math.Atan2(80, rentyoku) * 180 / Math.PI)
-        ' ka2 places the label. The mean of the two points 3/7 of the way in from each end, each
-        ' turned by ka2, lies on the perpendicular through the midpoint. For a 400 px segment that
+        Dim kaku As Single = Math.Abs(Math.Atan2(80, kyori) * 180 / Math.PI)
+        ' kaku2 places the label. The mean of the two points 3/7 of the way in from each end, each
+        ' turned by kaku2, lies on the perpendicular through the midpoint. For a 400 px segment that
         ' is about 45 px out.
-        Dim ka2 As Single = Math.Abs(Math.Atan2(110, rentyoku) * 180 / Math.PI)
-        Dim c1x, c2x, c3x, dc1x, dc2x, dc3x, c1y, c2y, c3y, dc1y, dc2y, dc3y As Integer
-        Dim xwasi, yyasi As Integer
+        Dim kaku2 As Single = Math.Abs(Math.Atan2(110, kyori) * 180 / Math.PI)
+        Dim aax, bbx, ddx, eex, ffx, ggx, aay, bby, ddy, eey, ffy, ggy As Integer
+        Dim ccx, ccy As Integer
         If syurui = 1 Then
-            c1x = ax + tti * Math.Cos((dointen + ka * 1.5) / 180 * Math.PI)
-            c1y = ay + tti * Math.Sin((dointen + ka * 1.5) / 180 * Math.PI)
-            c2x = ax + tti2 * Math.Cos((dointen + ka * 1.2) / 180 * Math.PI)
-            c2y = ay + tti2 * Math.Sin((dointen + ka * 1.2) / 180 * Math.PI)
-            c3x = ax + tti3 * Math.Cos((dointen + ka * 1) / 180 * Math.PI)
-            c3y = ay + tti3 * Math.Sin((dointen + ka * 1) / 180 * Math.PI)
-            dc1x = bx + tti3 * Math.Cos((180 + dointen - ka * 1) / 180 * Math.PI)
-            dc1y = by + tti3 * Math.Sin((180 + dointen - ka * 1) / 180 * Math.PI)
-            dc2x = bx + tti2 * Math.Cos((180 + dointen - ka * 1.2) / 180 * Math.PI)
-            dc2y = by + tti2 * Math.Sin((180 + dointen - ka * 1.2) / 180 * Math.PI)
-            dc3x = bx + tti * Math.Cos((180 + dointen - ka * 1.5) / 180 * Math.PI)
-            dc3y = by + tti * Math.Sin((180 + dointen - ka * 1.5) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb + kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb + kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb + kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb + kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb + kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb + kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb - kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb - kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb - kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb - kaku * 1.5) / 180 * Math.PI)
 
-            Dim x1sita As Integer = ax + tti3 * Math.Cos((dointen + ka2 * 1) / 180 * Math.PI)
-            Dim y1sita As Integer = ay + tti3 * Math.Sin((dointen + ka2 * 1) / 180 * Math.PI)
+            Dim eex2 As Integer = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            Dim eey2 As Integer = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
 
-            Dim x2sita As Integer = bx + tti3 * Math.Cos((180 + dointen - ka2 * 1) / 180 * Math.PI)
-            Dim y2sita As Integer = by + tti3 * Math.Sin((180 + dointen - ka2 * 1) / 180 * Math.PI)
+            Dim ffx2 As Integer = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            Dim ffy2 As Integer = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
 
-            xwasi = (x1sita + x2sita) / 2
-            yyasi = (y1sita + y2sita) / 2
+            ccx = (eex2 + ffx2) / 2
+            ccy = (eey2 + ffy2) / 2
 
         Else
-            c1x = ax + tti * Math.Cos((dointen - ka * 1.5) / 180 * Math.PI)
-            c1y = ay + tti * Math.Sin((dointen - ka * 1.5) / 180 * Math.PI)
-            c2x = ax + tti2 * Math.Cos((dointen - ka * 1.2) / 180 * Math.PI)
-            c2y = ay + tti2 * Math.Sin((dointen - ka * 1.2) / 180 * Math.PI)
-            c3x = ax + tti3 * Math.Cos((dointen - ka * 1) / 180 * Math.PI)
-            c3y = ay + tti3 * Math.Sin((dointen - ka * 1) / 180 * Math.PI)
-            dc1x = bx + tti3 * Math.Cos((180 + dointen + ka * 1) / 180 * Math.PI)
-            dc1y = by + tti3 * Math.Sin((180 + dointen + ka * 1) / 180 * Math.PI)
-            dc2x = bx + tti2 * Math.Cos((180 + dointen + ka * 1.2) / 180 * Math.PI)
-            dc2y = by + tti2 * Math.Sin((180 + dointen + ka * 1.2) / 180 * Math.PI)
-            dc3x = bx + tti * Math.Cos((180 + dointen + ka * 1.5) / 180 * Math.PI)
-            dc3y = by + tti * Math.Sin((180 + dointen + ka * 1.5) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb - kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb - kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb - kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb - kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb - kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb - kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb + kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb + kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb + kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb + kaku * 1.5) / 180 * Math.PI)
 
-            Dim x1sita As Integer = ax + tti3 * Math.Cos((dointen - ka2 * 1) / 180 * Math.PI)
-            Dim y1sita As Integer = ay + tti3 * Math.Sin((dointen - ka2 * 1) / 180 * Math.PI)
+            Dim eex2 As Integer = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            Dim eey2 As Integer = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
 
-            Dim x2sita As Integer = bx + tti3 * Math.Cos((180 + dointen + ka2 * 1) / 180 * Math.PI)
-            Dim y2sita As Integer = by + tti3 * Math.Sin((180 + dointen + ka2 * 1) / 180 * Math.PI)
+            Dim ffx2 As Integer = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            Dim ffy2 As Integer = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
 
-            xwasi = (x1sita + x2sita) / 2
-            yyasi = (y1sita + y2sita) / 2
+            ccx = (eex2 + ffx2) / 2
+            ccy = (eey2 + ffy2) / 2
         End If
 
         ' A label closer than about 31.6 px (√1000) to the midpoint, as on short segments, has its
         ' x offset stretched 1.8 times; y is kept. Example: a 60 px segment puts the label about
         ' 23 px out, which is under the limit.
-        If (xwasi - wax) ^ 2 + (yyasi - way) ^ 2 < 1000 Then
-            xwasi = (xwasi - wax) * 1.8 + wax
+        If (ccx - hei) ^ 2 + (ccy - tate) ^ 2 < 1000 Then
+            ccx = (ccx - hei) * 1.8 + hei
         End If
         ' Labels move 20 px along x. The branches for labels starting with a lowercase letter, and
         ' all of modori 1, add the 20 px back.
         If syurui = 1 Then
-            xwasi = xwasi - 20
+            ccx = ccx - 20
         Else
-            xwasi = xwasi + 20
+            ccx = ccx + 20
         End If
         Dim hh As String = ""
         Dim hyouzi As Integer
@@ -828,16 +828,16 @@ Public Class Form21
                     ' the other branch.
                     If sh >= "a" And hh2 < "{" Then
                         If syurui = 1 Then
-                            xwasi = xwasi + 20
+                            ccx = ccx + 20
                         Else
-                            xwasi = xwasi - 20
+                            ccx = ccx - 20
                         End If
-                        g.DrawString(hh2, fntcc, Brushes.Black, xwasi - ww, yyasi - 18)
-                        g.DrawString(hh, fnt1, Brushes.Black, xwasi - ww + hh2.Length * 15 + 2, yyasi - 12)
+                        g.DrawString(hh2, fntcc, Brushes.Black, ccx - ww, ccy - 18)
+                        g.DrawString(hh, fnt1, Brushes.Black, ccx - ww + hh2.Length * 15 + 2, ccy - 12)
                     Else
                         hh2 = sh
                         Dim mozi As Integer = 0
-                        japanX = xwasi - ww
+                        japanX = ccx - ww
                         Dim kurosenX As Integer = 0
                         Dim ewasi As Integer = 0
                         ' Drawn one character at a time, 14 px each. After a √, 5 px more are
@@ -845,46 +845,46 @@ Public Class Form21
                         ' past the last character.
                         For j = 1 To hh2.Length
                             If Strings.Left(hh2, 1) = "√" Then
-                                g.DrawString("√", fnt1, Brushes.Black, japanX, yyasi - 12)
+                                g.DrawString("√", fnt1, Brushes.Black, japanX, ccy - 12)
                                 japanX = japanX + 14 + 5
                                 kurosenX = japanX
                             Else
-                                g.DrawString(Strings.Left(hh2, 1), fnt1, Brushes.Black, japanX, yyasi - 12)
+                                g.DrawString(Strings.Left(hh2, 1), fnt1, Brushes.Black, japanX, ccy - 12)
                                 japanX = japanX + 14
                             End If
                             hh2 = hh2.Substring(1)
                         Next
                         ewasi = japanX + 7
                         If kurosenX <> 0 Then
-                            g.DrawLine(pen2b, kurosenX, yyasi - 12 + 2, ewasi, yyasi - 12 + 1)
+                            g.DrawLine(pen2b, kurosenX, ccy - 12 + 2, ewasi, ccy - 12 + 1)
                         End If
-                        g.DrawString(hh, fnt1, Brushes.Black, japanX + 5, yyasi - 12)
+                        g.DrawString(hh, fnt1, Brushes.Black, japanX + 5, ccy - 12)
                     End If
                 End If
 
-                Senatai = rentyoku / bai
+                Senatai = kyori / bai
 
             Case 1
-                Dim hh2 As String = Math.Round(rentyoku / bai).ToString
+                Dim hh2 As String = Math.Round(kyori / bai).ToString
                 hh = ""
                 If sen = True Then hh = "cm"
                 Dim hh3 As String = hh2 & hh
                 Dim ww As Integer = hh3.Length / 2 * 15
                 If write = True Then
                     If syurui = 1 Then
-                        xwasi = xwasi + 20
+                        ccx = ccx + 20
                     Else
-                        xwasi = xwasi - 20
+                        ccx = ccx - 20
                     End If
                     If hh2 >= "a" And hh2 < "{" Then
-                        g.DrawString(hh2, fntcc, Brushes.Black, xwasi - ww, yyasi - 18)
-                        g.DrawString(hh, fnt1, Brushes.Black, xwasi - ww + hh2.Length * 15 + 2, yyasi - 12)
+                        g.DrawString(hh2, fntcc, Brushes.Black, ccx - ww, ccy - 18)
+                        g.DrawString(hh, fnt1, Brushes.Black, ccx - ww + hh2.Length * 15 + 2, ccy - 12)
                     Else
-                        g.DrawString(hh2, fnt1, Brushes.Black, xwasi - ww, yyasi - 12)
-                        g.DrawString(hh, fnt1, Brushes.Black, xwasi - ww + hh2.Length * 15, yyasi - 12)
+                        g.DrawString(hh2, fnt1, Brushes.Black, ccx - ww, ccy - 12)
+                        g.DrawString(hh, fnt1, Brushes.Black, ccx - ww + hh2.Length * 15, ccy - 12)
                     End If
                 End If
-                Senatai = rentyoku / bai
+                Senatai = kyori / bai
 
             Case 2
                 Dim hh2 As String = sh
@@ -897,8 +897,8 @@ Public Class Form21
                     ' with 2 px bars.
                     If Strings.Left(hh2, 1) = "#" Then
                         hh2 = sh
-                        Dim x1 = xwasi - ww
-                        Dim y1 = yyasi - 20 + 11
+                        Dim x1 = ccx - ww
+                        Dim y1 = ccy - 20 + 11
                         hh2 = hh2.Remove(0, 1) + " "
                         Dim p = hh2.IndexOf("/")
                         Dim fni = Strings.Left(hh2, p)
@@ -960,147 +960,147 @@ Public Class Form21
                             End If
                         End If
                         If sen = True Then
-                            g.DrawString(hh, fnt1, Brushes.Black, x1 + totyu + syo + 7 + plus + 5, yyasi - 12)
+                            g.DrawString(hh, fnt1, Brushes.Black, x1 + totyu + syo + 7 + plus + 5, ccy - 12)
                         End If
                     Else
                         If sh >= "a" And hh2 < "{" Then
                             If syurui = 1 Then
-                                xwasi = xwasi + 20
+                                ccx = ccx + 20
                             Else
-                                xwasi = xwasi - 20
+                                ccx = ccx - 20
                             End If
-                            g.DrawString(hh2, fntcc, Brushes.Black, xwasi - ww, yyasi - 18)
-                            g.DrawString(hh, fnt1, Brushes.Black, xwasi - ww + hh2.Length * 15 + 2, yyasi - 12)
+                            g.DrawString(hh2, fntcc, Brushes.Black, ccx - ww, ccy - 18)
+                            g.DrawString(hh, fnt1, Brushes.Black, ccx - ww + hh2.Length * 15 + 2, ccy - 12)
                         Else
                             hh2 = sh
                             Dim mozi As Integer = 0
-                            japanX = xwasi - ww
+                            japanX = ccx - ww
                             Dim kurosenX As Integer = 0
                             Dim ewasi As Integer = 0
                             For j = 1 To hh2.Length
                                 If Strings.Left(hh2, 1) = "√" Then
-                                    g.DrawString("√", fnt1, Brushes.Black, japanX, yyasi - 12)
+                                    g.DrawString("√", fnt1, Brushes.Black, japanX, ccy - 12)
                                     japanX = japanX + 14 + 5
                                     kurosenX = japanX
                                 Else
-                                    g.DrawString(Strings.Left(hh2, 1), fnt1, Brushes.Black, japanX, yyasi - 12)
+                                    g.DrawString(Strings.Left(hh2, 1), fnt1, Brushes.Black, japanX, ccy - 12)
                                     japanX = japanX + 14
                                 End If
                                 hh2 = hh2.Substring(1)
                             Next
                             ewasi = japanX + 7
                             If kurosenX <> 0 Then
-                                g.DrawLine(pen2b, kurosenX, yyasi - 12 + 2, ewasi, yyasi - 12 + 1)
+                                g.DrawLine(pen2b, kurosenX, ccy - 12 + 2, ewasi, ccy - 12 + 1)
                             End If
                             If sen = True Then
-                                g.DrawString(hh, fnt1, Brushes.Black, japanX + 5, yyasi - 12)
+                                g.DrawString(hh, fnt1, Brushes.Black, japanX + 5, ccy - 12)
                             End If
                         End If
                     End If
                 End If
                 ' modori 2 returns pixels, not units. Callers that only need a pixel length to
                 ' choose syurui pass bai 1 here, or with modori 1.
-                Senatai = Math.Round(rentyoku)
+                Senatai = Math.Round(kyori)
 
             Case 3
-                Dim hh2 As String = Math.Round(rentyoku / bai).ToString
+                Dim hh2 As String = Math.Round(kyori / bai).ToString
                 hh = ""
                 If sen = True Then hh = "cm"
                 Dim hh3 As String = hh2 & hh
                 Dim ww As Integer = hh3.Length / 2 * 15
                 If write = True Then
                     If hh2 >= "a" And hh2 < "{" Then
-                        g.DrawString(hh2, fntcc, Brushes.Black, xwasi - ww, yyasi - 18)
-                        g.DrawString(hh, fnt1, Brushes.Black, xwasi - ww + hh2.Length * 15 + 2, yyasi - 12)
+                        g.DrawString(hh2, fntcc, Brushes.Black, ccx - ww, ccy - 18)
+                        g.DrawString(hh, fnt1, Brushes.Black, ccx - ww + hh2.Length * 15 + 2, ccy - 12)
                     Else
-                        g.DrawString(hh2, fnt1, Brushes.Black, xwasi - ww, yyasi - 12)
-                        g.DrawString(hh, fnt1, Brushes.Black, xwasi - ww + hh2.Length * 15, yyasi - 12)
+                        g.DrawString(hh2, fnt1, Brushes.Black, ccx - ww, ccy - 12)
+                        g.DrawString(hh, fnt1, Brushes.Black, ccx - ww + hh2.Length * 15, ccy - 12)
                     End If
                 End If
-                Senatai = Math.Round(rentyoku)
+                Senatai = Math.Round(kyori)
         End Select
 
         If write = True Then
-            Dim pt As Point() = {New Point(ax, ay), New Point(c1x, c1y), New Point(c2x, c2y), New Point(c3x, c3y),
-                                 New Point(dc1x, dc1y), New Point(dc2x, dc2y), New Point(dc3x, dc3y), New Point(bx, by)}
+            Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ddx, ddy),
+                                 New Point(eex, eey), New Point(ffx, ffy), New Point(ggx, ggy), New Point(bx, by)}
             g.DrawCurve(npen, pt, 0.2F)
         End If
     End Function
 
     ''' <summary>
-    ''' Same as Senatai, except that ka and ka2 come from 150 and 170 instead of 80 and 110. This
-    ''' bows the curve wider and sets the label further out for long sides. Keep the two functions
-    ''' in step.
+    ''' Same as Senatai, except that kaku and kaku2 come from 150 and 170 instead of 80 and 110.
+    ''' This bows the curve wider and sets the label further out for long sides. Keep the two
+    ''' functions in step.
     ''' </summary>
     Function Senatailong(ax As Integer, ay As Integer, bx As Integer, by As Integer, bai As Integer, syurui As Integer, sh As String, sen As Boolean, modori As Integer, write As Boolean) As Integer
-        Dim wax As Integer = (ax + bx) / 2
-        Dim way As Integer = (ay + by) / 2
+        Dim hei As Integer = (ax + bx) / 2
+        Dim tate As Integer = (ay + by) / 2
         npen.DashPattern = New Single() {4, 4, 4, 4}
-        Dim dointen As Single = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
-        Dim rentyoku As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim tti As Integer = rentyoku / 7
-        Dim tti2 As Integer = rentyoku * 2 / 7
-        Dim tti3 As Integer = rentyoku * 3 / 7
-        ' At 400 px, ka = atan(150/400) = 20.6°, so the middle control points sit about 171 × sin
+        Dim bb As Single = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        Dim kyori As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
+        ' At 400 px, kaku = atan(150/400) = 20.6°, so the middle control points sit about 171 × sin
         ' 20.6° ≈ 60 px off the line, against 34 px in Senatai.
-        Dim ka As Single = Math.Abs(Math.Atan2(150, rentyoku) * 180 / Math.PI)
-        Dim ka2 As Single = Math.Abs(Math.Atan2(170, rentyoku) * 180 / Math.PI)
-        Dim c1x, c2x, c3x, dc1x, dc2x, dc3x, c1y, c2y, c3y, dc1y, dc2y, dc3y As Integer
-        Dim xwasi, yyasi As Integer
+        Dim kaku As Single = Math.Abs(Math.Atan2(150, kyori) * 180 / Math.PI)
+        Dim kaku2 As Single = Math.Abs(Math.Atan2(170, kyori) * 180 / Math.PI)
+        Dim aax, bbx, ddx, eex, ffx, ggx, aay, bby, ddy, eey, ffy, ggy As Integer
+        Dim ccx, ccy As Integer
         If syurui = 1 Then
-            c1x = ax + tti * Math.Cos((dointen + ka * 1.5) / 180 * Math.PI)
-            c1y = ay + tti * Math.Sin((dointen + ka * 1.5) / 180 * Math.PI)
-            c2x = ax + tti2 * Math.Cos((dointen + ka * 1.2) / 180 * Math.PI)
-            c2y = ay + tti2 * Math.Sin((dointen + ka * 1.2) / 180 * Math.PI)
-            c3x = ax + tti3 * Math.Cos((dointen + ka * 1) / 180 * Math.PI)
-            c3y = ay + tti3 * Math.Sin((dointen + ka * 1) / 180 * Math.PI)
-            dc1x = bx + tti3 * Math.Cos((180 + dointen - ka * 1) / 180 * Math.PI)
-            dc1y = by + tti3 * Math.Sin((180 + dointen - ka * 1) / 180 * Math.PI)
-            dc2x = bx + tti2 * Math.Cos((180 + dointen - ka * 1.2) / 180 * Math.PI)
-            dc2y = by + tti2 * Math.Sin((180 + dointen - ka * 1.2) / 180 * Math.PI)
-            dc3x = bx + tti * Math.Cos((180 + dointen - ka * 1.5) / 180 * Math.PI)
-            dc3y = by + tti * Math.Sin((180 + dointen - ka * 1.5) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb + kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb + kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb + kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb + kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb + kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb + kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb - kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb - kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb - kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb - kaku * 1.5) / 180 * Math.PI)
 
-            Dim x1sita As Integer = ax + tti3 * Math.Cos((dointen + ka2 * 1) / 180 * Math.PI)
-            Dim y1sita As Integer = ay + tti3 * Math.Sin((dointen + ka2 * 1) / 180 * Math.PI)
+            Dim eex2 As Integer = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            Dim eey2 As Integer = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
 
-            Dim x2sita As Integer = bx + tti3 * Math.Cos((180 + dointen - ka2 * 1) / 180 * Math.PI)
-            Dim y2sita As Integer = by + tti3 * Math.Sin((180 + dointen - ka2 * 1) / 180 * Math.PI)
+            Dim ffx2 As Integer = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            Dim ffy2 As Integer = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
 
-            xwasi = (x1sita + x2sita) / 2
-            yyasi = (y1sita + y2sita) / 2
+            ccx = (eex2 + ffx2) / 2
+            ccy = (eey2 + ffy2) / 2
 
         Else
-            c1x = ax + tti * Math.Cos((dointen - ka * 1.5) / 180 * Math.PI)
-            c1y = ay + tti * Math.Sin((dointen - ka * 1.5) / 180 * Math.PI)
-            c2x = ax + tti2 * Math.Cos((dointen - ka * 1.2) / 180 * Math.PI)
-            c2y = ay + tti2 * Math.Sin((dointen - ka * 1.2) / 180 * Math.PI)
-            c3x = ax + tti3 * Math.Cos((dointen - ka * 1) / 180 * Math.PI)
-            c3y = ay + tti3 * Math.Sin((dointen - ka * 1) / 180 * Math.PI)
-            dc1x = bx + tti3 * Math.Cos((180 + dointen + ka * 1) / 180 * Math.PI)
-            dc1y = by + tti3 * Math.Sin((180 + dointen + ka * 1) / 180 * Math.PI)
-            dc2x = bx + tti2 * Math.Cos((180 + dointen + ka * 1.2) / 180 * Math.PI)
-            dc2y = by + tti2 * Math.Sin((180 + dointen + ka * 1.2) / 180 * Math.PI)
-            dc3x = bx + tti * Math.Cos((180 + dointen + ka * 1.5) / 180 * Math.PI)
-            dc3y = by + tti * Math.Sin((180 + dointen + ka * 1.5) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb - kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb - kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb - kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb - kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb - kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb - kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb + kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb + kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb + kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb + kaku * 1.5) / 180 * Math.PI)
 
-            Dim x1sita As Integer = ax + tti3 * Math.Cos((dointen - ka2 * 1) / 180 * Math.PI)
-            Dim y1sita As Integer = ay + tti3 * Math.Sin((dointen - ka2 * 1) / 180 * Math.PI)
+            Dim eex2 As Integer = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            Dim eey2 As Integer = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
 
-            Dim x2sita As Integer = bx + tti3 * Math.Cos((180 + dointen + ka2 * 1) / 180 * Math.PI)
-            Dim y2sita As Integer = by + tti3 * Math.Sin((180 + dointen + ka2 * 1) / 180 * Math.PI)
+            Dim ffx2 As Integer = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            Dim ffy2 As Integer = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
 
-            xwasi = (x1sita + x2sita) / 2
-            yyasi = (y1sita + y2sita) / 2
+            ccx = (eex2 + ffx2) / 2
+            ccy = (eey2 + ffy2) / 2
         End If
 
-        If (xwasi - wax) ^ 2 + (yyasi - way) ^ 2 < 1000 Then
-            xwasi = (xwasi - wax) * 1.8 + wax
+        If (ccx - hei) ^ 2 + (ccy - tate) ^ 2 < 1000 Then
+            ccx = (ccx - hei) * 1.8 + hei
         End If
         If syurui = 1 Then
-            xwasi = xwasi - 20
+            ccx = ccx - 20
         Else
-            xwasi = xwasi + 20
+            ccx = ccx + 20
         End If
         Dim hh As String = ""
         Dim hyouzi As Integer
@@ -1115,60 +1115,60 @@ Public Class Form21
                 If write = True Then
                     If sh >= "a" And hh2 < "{" Then
                         If syurui = 1 Then
-                            xwasi = xwasi + 20
+                            ccx = ccx + 20
                         Else
-                            xwasi = xwasi - 20
+                            ccx = ccx - 20
                         End If
-                        g.DrawString(hh2, fntcc, Brushes.Black, xwasi - ww, yyasi - 18)
-                        g.DrawString(hh, fnt1, Brushes.Black, xwasi - ww + hh2.Length * 15 + 2, yyasi - 12)
+                        g.DrawString(hh2, fntcc, Brushes.Black, ccx - ww, ccy - 18)
+                        g.DrawString(hh, fnt1, Brushes.Black, ccx - ww + hh2.Length * 15 + 2, ccy - 12)
                     Else
                         hh2 = sh
                         Dim mozi As Integer = 0
-                        japanX = xwasi - ww
+                        japanX = ccx - ww
                         Dim kurosenX As Integer = 0
                         Dim ewasi As Integer = 0
                         For j = 1 To hh2.Length
                             If Strings.Left(hh2, 1) = "√" Then
-                                g.DrawString("√", fnt1, Brushes.Black, japanX, yyasi - 12)
+                                g.DrawString("√", fnt1, Brushes.Black, japanX, ccy - 12)
                                 japanX = japanX + 14 + 5
                                 kurosenX = japanX
                             Else
-                                g.DrawString(Strings.Left(hh2, 1), fnt1, Brushes.Black, japanX, yyasi - 12)
+                                g.DrawString(Strings.Left(hh2, 1), fnt1, Brushes.Black, japanX, ccy - 12)
                                 japanX = japanX + 14
                             End If
                             hh2 = hh2.Substring(1)
                         Next
                         ewasi = japanX + 7
                         If kurosenX <> 0 Then
-                            g.DrawLine(pen2b, kurosenX, yyasi - 12 + 2, ewasi, yyasi - 12 + 1)
+                            g.DrawLine(pen2b, kurosenX, ccy - 12 + 2, ewasi, ccy - 12 + 1)
                         End If
-                        g.DrawString(hh, fnt1, Brushes.Black, japanX + 5, yyasi - 12)
+                        g.DrawString(hh, fnt1, Brushes.Black, japanX + 5, ccy - 12)
                     End If
                 End If
 
-                Senatailong = rentyoku / bai
+                Senatailong = kyori / bai
 
             Case 1
-                Dim hh2 As String = Math.Round(rentyoku / bai).ToString
+                Dim hh2 As String = Math.Round(kyori / bai).ToString
                 hh = ""
                 If sen = True Then hh = "cm"
                 Dim hh3 As String = hh2 & hh
                 Dim ww As Integer = hh3.Length / 2 * 15
                 If write = True Then
                     If syurui = 1 Then
-                        xwasi = xwasi + 20
+                        ccx = ccx + 20
                     Else
-                        xwasi = xwasi - 20
+                        ccx = ccx - 20
                     End If
                     If hh2 >= "a" And hh2 < "{" Then
-                        g.DrawString(hh2, fntcc, Brushes.Black, xwasi - ww, yyasi - 18)
-                        g.DrawString(hh, fnt1, Brushes.Black, xwasi - ww + hh2.Length * 15 + 2, yyasi - 12)
+                        g.DrawString(hh2, fntcc, Brushes.Black, ccx - ww, ccy - 18)
+                        g.DrawString(hh, fnt1, Brushes.Black, ccx - ww + hh2.Length * 15 + 2, ccy - 12)
                     Else
-                        g.DrawString(hh2, fnt1, Brushes.Black, xwasi - ww, yyasi - 12)
-                        g.DrawString(hh, fnt1, Brushes.Black, xwasi - ww + hh2.Length * 15, yyasi - 12)
+                        g.DrawString(hh2, fnt1, Brushes.Black, ccx - ww, ccy - 12)
+                        g.DrawString(hh, fnt1, Brushes.Black, ccx - ww + hh2.Length * 15, ccy - 12)
                     End If
                 End If
-                Senatailong = rentyoku / bai
+                Senatailong = kyori / bai
 
             Case 2
                 Dim hh2 As String = sh
@@ -1179,8 +1179,8 @@ Public Class Form21
                 If write = True Then
                     If Strings.Left(hh2, 1) = "#" Then
                         hh2 = sh
-                        Dim x1 = xwasi - ww
-                        Dim y1 = yyasi - 20 + 11
+                        Dim x1 = ccx - ww
+                        Dim y1 = ccy - 20 + 11
                         hh2 = hh2.Remove(0, 1) + " "
                         Dim p = hh2.IndexOf("/")
                         Dim fni = Strings.Left(hh2, p)
@@ -1242,67 +1242,67 @@ Public Class Form21
                             End If
                         End If
                         If sen = True Then
-                            g.DrawString(hh, fnt1, Brushes.Black, x1 + totyu + syo + 7 + plus + 5, yyasi - 12)
+                            g.DrawString(hh, fnt1, Brushes.Black, x1 + totyu + syo + 7 + plus + 5, ccy - 12)
                         End If
                     Else
                         If sh >= "a" And hh2 < "{" Then
                             If syurui = 1 Then
-                                xwasi = xwasi + 20
+                                ccx = ccx + 20
                             Else
-                                xwasi = xwasi - 20
+                                ccx = ccx - 20
                             End If
-                            g.DrawString(hh2, fntcc, Brushes.Black, xwasi - ww, yyasi - 18)
-                            g.DrawString(hh, fnt1, Brushes.Black, xwasi - ww + hh2.Length * 15 + 2, yyasi - 12)
+                            g.DrawString(hh2, fntcc, Brushes.Black, ccx - ww, ccy - 18)
+                            g.DrawString(hh, fnt1, Brushes.Black, ccx - ww + hh2.Length * 15 + 2, ccy - 12)
                         Else
                             hh2 = sh
                             Dim mozi As Integer = 0
-                            japanX = xwasi - ww
+                            japanX = ccx - ww
                             Dim kurosenX As Integer = 0
                             Dim ewasi As Integer = 0
                             For j = 1 To hh2.Length
                                 If Strings.Left(hh2, 1) = "√" Then
-                                    g.DrawString("√", fnt1, Brushes.Black, japanX, yyasi - 12)
+                                    g.DrawString("√", fnt1, Brushes.Black, japanX, ccy - 12)
                                     japanX = japanX + 14 + 5
                                     kurosenX = japanX
                                 Else
-                                    g.DrawString(Strings.Left(hh2, 1), fnt1, Brushes.Black, japanX, yyasi - 12)
+                                    g.DrawString(Strings.Left(hh2, 1), fnt1, Brushes.Black, japanX, ccy - 12)
                                     japanX = japanX + 14
                                 End If
                                 hh2 = hh2.Substring(1)
                             Next
                             ewasi = japanX + 7
                             If kurosenX <> 0 Then
-                                g.DrawLine(pen2b, kurosenX, yyasi - 12 + 2, ewasi, yyasi - 12 + 1)
+                                g.DrawLine(pen2b, kurosenX, ccy - 12 + 2, ewasi, ccy - 12 + 1)
                             End If
                             If sen = True Then
-                                g.DrawString(hh, fnt1, Brushes.Black, japanX + 5, yyasi - 12)
+                                g.DrawString(hh, fnt1, Brushes.Black, japanX + 5, ccy - 12)
                             End If
                         End If
                     End If
                 End If
-                Senatailong = Math.Round(rentyoku)
+                Senatailong = Math.Round(kyori)
 
             Case 3
-                Dim hh2 As String = Math.Round(rentyoku / bai).ToString
+                Dim hh2 As String = Math.Round(kyori / bai).ToString
                 hh = ""
                 If sen = True Then hh = "cm"
                 Dim hh3 As String = hh2 & hh
                 Dim ww As Integer = hh3.Length / 2 * 15
                 If write = True Then
                     If hh2 >= "a" And hh2 < "{" Then
-                        g.DrawString(hh2, fntcc, Brushes.Black, xwasi - ww, yyasi - 18)
-                        g.DrawString(hh, fnt1, Brushes.Black, xwasi - ww + hh2.Length * 15 + 2, yyasi - 12)
+                        g.DrawString(hh2, fntcc, Brushes.Black, ccx - ww, ccy - 18)
+                        g.DrawString(hh, fnt1, Brushes.Black, ccx - ww + hh2.Length * 15 + 2, ccy - 12)
                     Else
-                        g.DrawString(hh2, fnt1, Brushes.Black, xwasi - ww, yyasi - 12)
-                        g.DrawString(hh, fnt1, Brushes.Black, xwasi - ww + hh2.Length * 15, yyasi - 12)
+                        g.DrawString(hh2, fnt1, Brushes.Black, ccx - ww, ccy - 12)
+                        g.DrawString(hh, fnt1, Brushes.Black, ccx - ww + hh2.Length * 15, ccy - 12)
                     End If
                 End If
-                Senatailong = Math.Round(rentyoku)
+                Senatailong = Math.Round(kyori)
         End Select
 
         If write = True Then
-            Dim pt As Point() = {New Point(ax, ay), New Point(c1x, c1y), New Point(c2x, c2y), New Point(c3x, c3y),
-                                 New Point(dc1x, dc1y), New Point(dc2x, dc2y), New Point(dc3x, dc3y), New Point(bx, by)}
+            Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ddx, ddy),
+                                 New Point(eex, eey), New Point(ffx, ffy), New Point(ggx, ggy), New Point(bx, by)}
             g.DrawCurve(npen, pt, 0.2F)
         End If
     End Function

@@ -667,79 +667,79 @@ Public Class Form41
     ''' </summary>
     Public Function Senatai(ax As Integer, ay As Integer, bx As Integer, by As Integer, bai As Integer, syurui As Integer, sh As String,
                             sen As Boolean, modori As Integer, write As Boolean) As Integer
-        Dim kaku As Single '直線ABと直線x軸の角度を求める
-        Dim kaku1 As Single
+        Dim bb As Single '直線ABと直線x軸の角度を求める
+        Dim kaku As Single
         Dim kaku2 As Single
         Dim hst, st, st2 As String
-        Dim txx, tyy As Integer
+        Dim hei, tate As Integer
         Dim sanaba As Integer
         Dim zx, l, ln As Integer
-        txx = (ax + bx) / 2
-        tyy = (ay + by) / 2
+        hei = (ax + bx) / 2
+        tate = (ay + by) / 2
         ' Sets the dash on the shared npen on each call; the dashed curves of this function and
         ' Senatailong both use it.
         npen.DashPattern = New Single() {4, 4, 4, 4}
 
-        kaku = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        bb = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
         ' Pixel length of AB, rounded to a whole number; every cm value below starts from this
         ' integer.
-        Dim nbun As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim nbun1 As Integer = nbun / 7
-        Dim nbun2 As Integer = nbun * 2 / 7
-        Dim nbun3 As Integer = nbun * 3 / 7
+        Dim kyori As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
         ' The inner curve points are turned off AB by multiples of atan(80 / length), so the bow
         ' stays about 33 px deep at any length. Example: for 350 px the angle is about 12.9
         ' degrees, and the point 150 px out sits about 33 px off the line. The 110 of kaku2 puts
         ' the label anchor about 47 px out, beyond the curve.
-        kaku1 = Math.Abs(Math.Atan2(80, nbun) * 180 / Math.PI)
-        kaku2 = Math.Abs(Math.Atan2(110, nbun) * 180 / Math.PI)
-        Dim ax11, ax12, ax13, bx11, bx12, bx13 As Integer
-        Dim ax21, ax22, ax23, bx21, bx22, bx23 As Integer
-        Dim mx, my, mbx, mby As Integer
+        kaku = Math.Abs(Math.Atan2(80, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(110, kyori) * 180 / Math.PI)
+        Dim aax, bbx, ddx, eex, ffx, ggx As Integer
+        Dim aay, bby, ddy, eey, ffy, ggy As Integer
+        Dim eex2, eey2, ffx2, ffy2 As Integer
         If syurui = 1 Then
-            ax11 = ax + nbun1 * Math.Cos((kaku + kaku1 * 1.5) / 180 * Math.PI)
-            ax21 = ay + nbun1 * Math.Sin((kaku + kaku1 * 1.5) / 180 * Math.PI)
-            ax12 = ax + nbun2 * Math.Cos((kaku + kaku1 * 1.2) / 180 * Math.PI)
-            ax22 = ay + nbun2 * Math.Sin((kaku + kaku1 * 1.2) / 180 * Math.PI)
-            ax13 = ax + nbun3 * Math.Cos((kaku + kaku1 * 1) / 180 * Math.PI)
-            ax23 = ay + nbun3 * Math.Sin((kaku + kaku1 * 1) / 180 * Math.PI)
-            bx11 = bx + nbun3 * Math.Cos((180 + kaku - kaku1 * 1) / 180 * Math.PI)
-            bx21 = by + nbun3 * Math.Sin((180 + kaku - kaku1 * 1) / 180 * Math.PI)
-            bx12 = bx + nbun2 * Math.Cos((180 + kaku - kaku1 * 1.2) / 180 * Math.PI)
-            bx22 = by + nbun2 * Math.Sin((180 + kaku - kaku1 * 1.2) / 180 * Math.PI)
-            bx13 = bx + nbun1 * Math.Cos((180 + kaku - kaku1 * 1.5) / 180 * Math.PI)
-            bx23 = by + nbun1 * Math.Sin((180 + kaku - kaku1 * 1.5) / 180 * Math.PI)
-            mx = ax + nbun3 * Math.Cos((kaku + kaku2 * 1) / 180 * Math.PI)
-            my = ay + nbun3 * Math.Sin((kaku + kaku2 * 1) / 180 * Math.PI)
-            mbx = bx + nbun3 * Math.Cos((180 + kaku - kaku2 * 1) / 180 * Math.PI)
-            mby = by + nbun3 * Math.Sin((180 + kaku - kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb + kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb + kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb + kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb + kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb + kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb + kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb - kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb - kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb - kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb - kaku * 1.5) / 180 * Math.PI)
+            eex2 = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            eey2 = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            ffx2 = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            ffy2 = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
 
         Else
-            ax11 = ax + nbun1 * Math.Cos((kaku - kaku1 * 1.5) / 180 * Math.PI)
-            ax21 = ay + nbun1 * Math.Sin((kaku - kaku1 * 1.5) / 180 * Math.PI)
-            ax12 = ax + nbun2 * Math.Cos((kaku - kaku1 * 1.2) / 180 * Math.PI)
-            ax22 = ay + nbun2 * Math.Sin((kaku - kaku1 * 1.2) / 180 * Math.PI)
-            ax13 = ax + nbun3 * Math.Cos((kaku - kaku1 * 1) / 180 * Math.PI)
-            ax23 = ay + nbun3 * Math.Sin((kaku - kaku1 * 1) / 180 * Math.PI)
-            bx11 = bx + nbun3 * Math.Cos((180 + kaku + kaku1 * 1) / 180 * Math.PI)
-            bx21 = by + nbun3 * Math.Sin((180 + kaku + kaku1 * 1) / 180 * Math.PI)
-            bx12 = bx + nbun2 * Math.Cos((180 + kaku + kaku1 * 1.2) / 180 * Math.PI)
-            bx22 = by + nbun2 * Math.Sin((180 + kaku + kaku1 * 1.2) / 180 * Math.PI)
-            bx13 = bx + nbun1 * Math.Cos((180 + kaku + kaku1 * 1.5) / 180 * Math.PI)
-            bx23 = by + nbun1 * Math.Sin((180 + kaku + kaku1 * 1.5) / 180 * Math.PI)
-            mx = ax + nbun3 * Math.Cos((kaku - kaku2 * 1) / 180 * Math.PI)
-            my = ay + nbun3 * Math.Sin((kaku - kaku2 * 1) / 180 * Math.PI)
-            mbx = bx + nbun3 * Math.Cos((180 + kaku + kaku2 * 1) / 180 * Math.PI)
-            mby = by + nbun3 * Math.Sin((180 + kaku + kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb - kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb - kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb - kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb - kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb - kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb - kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb + kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb + kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb + kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb + kaku * 1.5) / 180 * Math.PI)
+            eex2 = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            eey2 = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            ffx2 = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            ffy2 = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
 
         End If
-        Dim cx1 As Integer = (mx + mbx) / 2
-        Dim cy1 As Integer = (my + mby) / 2
+        Dim cx1 As Integer = (eex2 + ffx2) / 2
+        Dim cy1 As Integer = (eey2 + ffy2) / 2
         ' 1000 is the squared distance, about 31.6 px. If the label anchor lands that close to the
         ' segment midpoint, its x offset from the midpoint is stretched 1.8 times; y is left as
         ' is.
-        If (cx1 - txx) ^ 2 + (cy1 - tyy) ^ 2 < 1000 Then
-            cx1 = (cx1 - txx) * 1.8 + txx
+        If (cx1 - hei) ^ 2 + (cy1 - tate) ^ 2 < 1000 Then
+            cx1 = (cx1 - hei) * 1.8 + hei
         End If
         If syurui = 1 Then
             ' Moves the label a further 10 px left for syurui = 1 and right otherwise.
@@ -800,11 +800,11 @@ Public Class Form41
                     End If
                 End If
 
-                Senatai = nbun / bai
+                Senatai = kyori / bai
 
 
             Case 1
-                st = Math.Round(nbun / bai).ToString
+                st = Math.Round(kyori / bai).ToString
                 If sen Then hst = "cm"
                 st2 = st + hst
                 sanaba = (st2.Length / 2) * 15
@@ -828,7 +828,7 @@ Public Class Form41
                 ' Double to Integer conversion rounds half to even, as Math.Round does above, so
                 ' the value returned matches the number printed. Example: 250 px at 20 px/cm is
                 ' 12.5, which becomes 12 in both.
-                Senatai = nbun / bai
+                Senatai = kyori / bai
 
             Case 2
                 st = sh
@@ -951,10 +951,10 @@ Public Class Form41
 
                 ' Mode 2 ignores bai and returns the pixel length; the callers use it only for
                 ' drawing.
-                Senatai = Math.Round(nbun)
+                Senatai = Math.Round(kyori)
 
             Case 3
-                st = Math.Round(nbun / bai).ToString
+                st = Math.Round(kyori / bai).ToString
                 If sen Then hst = "cm"
                 st2 = st + hst
                 sanaba = (st2.Length / 2) * 15
@@ -970,12 +970,12 @@ Public Class Form41
 
                     End If
                 End If
-                Senatai = Math.Round(nbun)
+                Senatai = Math.Round(kyori)
         End Select
         ' The curve is drawn after the label, and only when write is set.
         If write Then
-            Dim pt As Point() = {New Point(ax, ay), New Point(ax11, ax21), New Point(ax12, ax22), New Point(ax13, ax23),
-                                 New Point(bx11, bx21), New Point(bx12, bx22), New Point(bx13, bx23), New Point(bx, by)}
+            Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ddx, ddy),
+                                 New Point(eex, eey), New Point(ffx, ffy), New Point(ggx, ggy), New Point(bx, by)}
             g.DrawCurve(npen, pt, 0.2F)
         End If
     End Function
@@ -985,68 +985,68 @@ Public Class Form41
     ''' </summary>
     Public Function Senatailong(ax As Integer, ay As Integer, bx As Integer, by As Integer, bai As Integer, syurui As Integer, sh As String,
                             sen As Boolean, modori As Integer, write As Boolean) As Integer
-        Dim kaku As Single '直線ABと直線x軸の角度を求める
-        Dim kaku1 As Single
+        Dim bb As Single '直線ABと直線x軸の角度を求める
+        Dim kaku As Single
         Dim kaku2 As Single
         Dim hst, st, st2 As String
-        Dim txx, tyy As Integer
+        Dim hei, tate As Integer
         Dim sanaba As Integer
         Dim zx, l, ln As Integer
-        txx = (ax + bx) / 2
-        tyy = (ay + by) / 2
+        hei = (ax + bx) / 2
+        tate = (ay + by) / 2
         npen.DashPattern = New Single() {4, 4, 4, 4}
 
-        kaku = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
-        Dim nbun As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim nbun1 As Integer = nbun / 7
-        Dim nbun2 As Integer = nbun * 2 / 7
-        Dim nbun3 As Integer = nbun * 3 / 7
-        kaku1 = Math.Abs(Math.Atan2(150, nbun) * 180 / Math.PI)
-        kaku2 = Math.Abs(Math.Atan2(170, nbun) * 180 / Math.PI)
-        Dim ax11, ax12, ax13, bx11, bx12, bx13 As Integer
-        Dim ax21, ax22, ax23, bx21, bx22, bx23 As Integer
-        Dim mx, my, mbx, mby As Integer
+        bb = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        Dim kyori As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
+        kaku = Math.Abs(Math.Atan2(150, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(170, kyori) * 180 / Math.PI)
+        Dim aax, bbx, ddx, eex, ffx, ggx As Integer
+        Dim aay, bby, ddy, eey, ffy, ggy As Integer
+        Dim eex2, eey2, ffx2, ffy2 As Integer
         If syurui = 1 Then
-            ax11 = ax + nbun1 * Math.Cos((kaku + kaku1 * 1.5) / 180 * Math.PI)
-            ax21 = ay + nbun1 * Math.Sin((kaku + kaku1 * 1.5) / 180 * Math.PI)
-            ax12 = ax + nbun2 * Math.Cos((kaku + kaku1 * 1.2) / 180 * Math.PI)
-            ax22 = ay + nbun2 * Math.Sin((kaku + kaku1 * 1.2) / 180 * Math.PI)
-            ax13 = ax + nbun3 * Math.Cos((kaku + kaku1 * 1) / 180 * Math.PI)
-            ax23 = ay + nbun3 * Math.Sin((kaku + kaku1 * 1) / 180 * Math.PI)
-            bx11 = bx + nbun3 * Math.Cos((180 + kaku - kaku1 * 1) / 180 * Math.PI)
-            bx21 = by + nbun3 * Math.Sin((180 + kaku - kaku1 * 1) / 180 * Math.PI)
-            bx12 = bx + nbun2 * Math.Cos((180 + kaku - kaku1 * 1.2) / 180 * Math.PI)
-            bx22 = by + nbun2 * Math.Sin((180 + kaku - kaku1 * 1.2) / 180 * Math.PI)
-            bx13 = bx + nbun1 * Math.Cos((180 + kaku - kaku1 * 1.5) / 180 * Math.PI)
-            bx23 = by + nbun1 * Math.Sin((180 + kaku - kaku1 * 1.5) / 180 * Math.PI)
-            mx = ax + nbun3 * Math.Cos((kaku + kaku2 * 1) / 180 * Math.PI)
-            my = ay + nbun3 * Math.Sin((kaku + kaku2 * 1) / 180 * Math.PI)
-            mbx = bx + nbun3 * Math.Cos((180 + kaku - kaku2 * 1) / 180 * Math.PI)
-            mby = by + nbun3 * Math.Sin((180 + kaku - kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb + kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb + kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb + kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb + kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb + kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb + kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb - kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb - kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb - kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb - kaku * 1.5) / 180 * Math.PI)
+            eex2 = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            eey2 = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            ffx2 = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            ffy2 = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
 
         Else
-            ax11 = ax + nbun1 * Math.Cos((kaku - kaku1 * 1.5) / 180 * Math.PI)
-            ax21 = ay + nbun1 * Math.Sin((kaku - kaku1 * 1.5) / 180 * Math.PI)
-            ax12 = ax + nbun2 * Math.Cos((kaku - kaku1 * 1.2) / 180 * Math.PI)
-            ax22 = ay + nbun2 * Math.Sin((kaku - kaku1 * 1.2) / 180 * Math.PI)
-            ax13 = ax + nbun3 * Math.Cos((kaku - kaku1 * 1) / 180 * Math.PI)
-            ax23 = ay + nbun3 * Math.Sin((kaku - kaku1 * 1) / 180 * Math.PI)
-            bx11 = bx + nbun3 * Math.Cos((180 + kaku + kaku1 * 1) / 180 * Math.PI)
-            bx21 = by + nbun3 * Math.Sin((180 + kaku + kaku1 * 1) / 180 * Math.PI)
-            bx12 = bx + nbun2 * Math.Cos((180 + kaku + kaku1 * 1.2) / 180 * Math.PI)
-            bx22 = by + nbun2 * Math.Sin((180 + kaku + kaku1 * 1.2) / 180 * Math.PI)
-            bx13 = bx + nbun1 * Math.Cos((180 + kaku + kaku1 * 1.5) / 180 * Math.PI)
-            bx23 = by + nbun1 * Math.Sin((180 + kaku + kaku1 * 1.5) / 180 * Math.PI)
-            mx = ax + nbun3 * Math.Cos((kaku - kaku2 * 1) / 180 * Math.PI)
-            my = ay + nbun3 * Math.Sin((kaku - kaku2 * 1) / 180 * Math.PI)
-            mbx = bx + nbun3 * Math.Cos((180 + kaku + kaku2 * 1) / 180 * Math.PI)
-            mby = by + nbun3 * Math.Sin((180 + kaku + kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb - kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb - kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb - kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb - kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb - kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb - kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb + kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb + kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb + kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb + kaku * 1.5) / 180 * Math.PI)
+            eex2 = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            eey2 = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            ffx2 = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            ffy2 = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
 
         End If
-        Dim cx1 As Integer = (mx + mbx) / 2
-        Dim cy1 As Integer = (my + mby) / 2
-        If (cx1 - txx) ^ 2 + (cy1 - tyy) ^ 2 < 1000 Then
-            cx1 = (cx1 - txx) * 1.8 + txx
+        Dim cx1 As Integer = (eex2 + ffx2) / 2
+        Dim cy1 As Integer = (eey2 + ffy2) / 2
+        If (cx1 - hei) ^ 2 + (cy1 - tate) ^ 2 < 1000 Then
+            cx1 = (cx1 - hei) * 1.8 + hei
         End If
         If syurui = 1 Then
             cx1 = cx1 - 20
@@ -1100,11 +1100,11 @@ Public Class Form41
                     End If
                 End If
 
-                Senatailong = nbun / bai
+                Senatailong = kyori / bai
 
 
             Case 1
-                st = Math.Round(nbun / bai).ToString
+                st = Math.Round(kyori / bai).ToString
                 If sen Then hst = "cm"
                 st2 = st + hst
                 sanaba = (st2.Length / 2) * 15
@@ -1125,7 +1125,7 @@ Public Class Form41
                     End If
                 End If
 
-                Senatailong = nbun / bai
+                Senatailong = kyori / bai
 
             Case 2
                 st = sh
@@ -1243,10 +1243,10 @@ Public Class Form41
                     End If
                 End If
 
-                Senatailong = Math.Round(nbun)
+                Senatailong = Math.Round(kyori)
 
             Case 3
-                st = Math.Round(nbun / bai).ToString
+                st = Math.Round(kyori / bai).ToString
                 If sen Then hst = "cm"
                 st2 = st + hst
                 sanaba = (st2.Length / 2) * 15
@@ -1262,11 +1262,11 @@ Public Class Form41
 
                     End If
                 End If
-                Senatailong = Math.Round(nbun)
+                Senatailong = Math.Round(kyori)
         End Select
         If write Then
-            Dim pt As Point() = {New Point(ax, ay), New Point(ax11, ax21), New Point(ax12, ax22), New Point(ax13, ax23),
-                                 New Point(bx11, bx21), New Point(bx12, bx22), New Point(bx13, bx23), New Point(bx, by)}
+            Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ddx, ddy),
+                                 New Point(eex, eey), New Point(ffx, ffy), New Point(ggx, ggy), New Point(bx, by)}
             g.DrawCurve(npen, pt, 0.2F)
         End If
     End Function

@@ -649,72 +649,72 @@ Public Class Form51
     ''' modori 1 or 3 and write False it only measures.
     ''' </summary>
     Function Senatai(ax As Integer, ay As Integer, bx As Integer, by As Integer, bai As Integer, syurui As Integer, sh As String, sen As Boolean, modori As Integer, write As Boolean) As Integer
-        Dim kaku, kaku1, kaku2 As Single
+        Dim bb, kaku, kaku2 As Single
         Dim sen1, st, cst As String
         Dim L As Integer
-        Dim ax1, ay1, ax2, ay2, ax3, ay3, bx1, by1, bx2, by2, bx3, by3 As Integer
-        Dim cx2, cy2, cx3, cy3 As Integer
+        Dim aax, aay, bbx, bby, ddx, ddy, eex, eey, ffx, ffy, ggx, ggy As Integer
+        Dim eex2, eey2, ffx2, ffy2 As Integer
         Dim hx, hy As Integer
         Dim tx, ty As Integer
-        Dim seil, rx As Integer
-        Dim mx, myy As Integer
-        mx = (ax + bx) / 2
-        myy = (ay + by) / 2
+        Dim kyori, rx As Integer
+        Dim hei, tate As Integer
+        hei = (ax + bx) / 2
+        tate = (ay + by) / 2
         ' npen is shared, so its dash pattern is set on every call.
         npen.DashPattern = New Single() {4, 4, 4, 4}
-        kaku = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
-        ' seil is the pixel length, held as a whole number.
-        seil = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim d3 As Integer = seil / 7
-        Dim d2 As Integer = seil * 2 / 7
-        Dim d4 As Integer = seil * 3 / 7
+        bb = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        ' kyori is the pixel length, held as a whole number.
+        kyori = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
         ' The curve's control points sit at 1/7, 2/7 and 3/7 of the length from each end, turned
-        ' away from AB by multiples of kaku1 = atan(80/length). For long segments the deepest
+        ' away from AB by multiples of kaku = atan(80/length). For long segments the deepest
         ' point is about 3/7·80 ≈ 34 px off the line. kaku2, from 110 px, puts the label beyond
         ' the curve.
-        kaku1 = Math.Abs(Math.Atan2(80, seil) * 180 / Math.PI)
-        kaku2 = Math.Abs(Math.Atan2(110, seil) * 180 / Math.PI)
+        kaku = Math.Abs(Math.Atan2(80, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(110, kyori) * 180 / Math.PI)
         If syurui = 1 Then
-            ax1 = ax + d3 * Math.Cos((kaku + kaku1 * 1.5) / 180 * Math.PI)
-            ay1 = ay + d3 * Math.Sin((kaku + kaku1 * 1.5) / 180 * Math.PI)
-            ax2 = ax + d2 * Math.Cos((kaku + kaku1 * 1.2) / 180 * Math.PI)
-            ay2 = ay + d2 * Math.Sin((kaku + kaku1 * 1.2) / 180 * Math.PI)
-            ax3 = ax + d4 * Math.Cos((kaku + kaku1 * 1) / 180 * Math.PI)
-            ay3 = ay + d4 * Math.Sin((kaku + kaku1 * 1) / 180 * Math.PI)
-            bx1 = bx + d4 * Math.Cos((180 + kaku - kaku1 * 1) / 180 * Math.PI)
-            by1 = by + d4 * Math.Sin((180 + kaku - kaku1 * 1) / 180 * Math.PI)
-            bx2 = bx + d2 * Math.Cos((180 + kaku - kaku1 * 1.2) / 180 * Math.PI)
-            by2 = by + d2 * Math.Sin((180 + kaku - kaku1 * 1.2) / 180 * Math.PI)
-            bx3 = bx + d3 * Math.Cos((180 + kaku - kaku1 * 1.5) / 180 * Math.PI)
-            by3 = by + d3 * Math.Sin((180 + kaku - kaku1 * 1.5) / 180 * Math.PI)
-            cx2 = ax + d4 * Math.Cos((kaku + kaku2 * 1) / 180 * Math.PI)
-            cy2 = ay + d4 * Math.Sin((kaku + kaku2 * 1) / 180 * Math.PI)
-            cx3 = bx + d4 * Math.Cos((180 + kaku - kaku2 * 1) / 180 * Math.PI)
-            cy3 = by + d4 * Math.Sin((180 + kaku - kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb + kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb + kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb + kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb + kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb + kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb + kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb - kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb - kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb - kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb - kaku * 1.5) / 180 * Math.PI)
+            eex2 = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            eey2 = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            ffx2 = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            ffy2 = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
         Else
-            ax1 = ax + d3 * Math.Cos((kaku - kaku1 * 1.5) / 180 * Math.PI)
-            ay1 = ay + d3 * Math.Sin((kaku - kaku1 * 1.5) / 180 * Math.PI)
-            ax2 = ax + d2 * Math.Cos((kaku - kaku1 * 1.2) / 180 * Math.PI)
-            ay2 = ay + d2 * Math.Sin((kaku - kaku1 * 1.2) / 180 * Math.PI)
-            ax3 = ax + d4 * Math.Cos((kaku - kaku1 * 1) / 180 * Math.PI)
-            ay3 = ay + d4 * Math.Sin((kaku - kaku1 * 1) / 180 * Math.PI)
-            bx1 = bx + d4 * Math.Cos((180 + kaku + kaku1 * 1) / 180 * Math.PI)
-            by1 = by + d4 * Math.Sin((180 + kaku + kaku1 * 1) / 180 * Math.PI)
-            bx2 = bx + d2 * Math.Cos((180 + kaku + kaku1 * 1.2) / 180 * Math.PI)
-            by2 = by + d2 * Math.Sin((180 + kaku + kaku1 * 1.2) / 180 * Math.PI)
-            bx3 = bx + d3 * Math.Cos((180 + kaku + kaku1 * 1.5) / 180 * Math.PI)
-            by3 = by + d3 * Math.Sin((180 + kaku + kaku1 * 1.5) / 180 * Math.PI)
-            cx2 = ax + d4 * Math.Cos((kaku - kaku2 * 1) / 180 * Math.PI)
-            cy2 = ay + d4 * Math.Sin((kaku - kaku2 * 1) / 180 * Math.PI)
-            cx3 = bx + d4 * Math.Cos((180 + kaku + kaku2 * 1) / 180 * Math.PI)
-            cy3 = by + d4 * Math.Sin((180 + kaku + kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb - kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb - kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb - kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb - kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb - kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb - kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb + kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb + kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb + kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb + kaku * 1.5) / 180 * Math.PI)
+            eex2 = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            eey2 = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            ffx2 = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            ffy2 = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
         End If
-        hx = (cx2 + cx3) / 2
-        hy = (cy2 + cy3) / 2
+        hx = (eex2 + ffx2) / 2
+        hy = (eey2 + ffy2) / 2
         ' If the label point lies within √1000 ≈ 32 px of AB's midpoint, its horizontal offset is
         ' stretched 1.8 times.
-        If (hx - mx) ^ 2 + (hy - myy) ^ 2 < 1000 Then
-            hx = (hx - mx) * 1.8 + mx
+        If (hx - hei) ^ 2 + (hy - tate) ^ 2 < 1000 Then
+            hx = (hx - hei) * 1.8 + hei
         End If
         If syurui = 1 Then
             hx = hx - 10
@@ -767,12 +767,12 @@ Public Class Form51
                         g.DrawString(sen1, fnt1, Brushes.Black, tx + 5, hy - 12)
                     End If
                 End If
-                Senatai = seil / bai
+                Senatai = kyori / bai
             Case 1
-                ' Math.Round rounds half to even. Storing seil/bai in the Integer result does the
+                ' Math.Round rounds half to even. Storing kyori/bai in the Integer result does the
                 ' same, so the label and the returned value agree: 250 px at bai 20 gives 12.5,
                 ' and both give 12.
-                cst = Math.Round(seil / bai).ToString
+                cst = Math.Round(kyori / bai).ToString
                 If sen Then
                     sen1 = "cm"
                 End If
@@ -792,7 +792,7 @@ Public Class Form51
                         g.DrawString(sen1, fnt1, Brushes.Black, hx - L + cst.Length * 15, hy - 12)
                     End If
                 End If
-                Senatai = seil / bai
+                Senatai = kyori / bai
             Case 2
                 cst = sh
                 If sen Then
@@ -899,9 +899,9 @@ Public Class Form51
                         End If
                     End If
                 End If
-                Senatai = Math.Round(seil)
+                Senatai = Math.Round(kyori)
             Case 3
-                cst = Math.Round(seil / bai).ToString
+                cst = Math.Round(kyori / bai).ToString
                 If sen Then
                     sen1 = "cm"
                 End If
@@ -916,12 +916,12 @@ Public Class Form51
                         g.DrawString(sen1, fnt1, Brushes.Black, hx - L + cst.Length * 15, hy - 12)
                     End If
                 End If
-                Senatai = Math.Round(seil)
+                Senatai = Math.Round(kyori)
         End Select
         ' The curve is drawn only when write is True.
         If write Then
-            Dim pt As Point() = {New Point(ax, ay), New Point(ax1, ay1), New Point(ax2, ay2), New Point(ax3, ay3),
-                                 New Point(bx1, by1), New Point(bx2, by2), New Point(bx3, by3), New Point(bx, by)}
+            Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ddx, ddy),
+                                 New Point(eex, eey), New Point(ffx, ffy), New Point(ggx, ggy), New Point(bx, by)}
             g.DrawCurve(npen, pt, 0.2)
         End If
     End Function
@@ -930,64 +930,64 @@ Public Class Form51
     ''' and 110) and the label shifts 20 px instead of 10. Changes to one usually belong in both.
     ''' </summary>
     Function Senatailong(ax As Integer, ay As Integer, bx As Integer, by As Integer, bai As Integer, syurui As Integer, sh As String, sen As Boolean, modori As Integer, write As Boolean) As Integer
-        Dim kaku, kaku1, kaku2 As Single
+        Dim bb, kaku, kaku2 As Single
         Dim sen1, st, cst As String
         Dim L As Integer
-        Dim ax1, ay1, ax2, ay2, ax3, ay3, bx1, by1, bx2, by2, bx3, by3 As Integer
-        Dim cx2, cy2, cx3, cy3 As Integer
+        Dim aax, aay, bbx, bby, ddx, ddy, eex, eey, ffx, ffy, ggx, ggy As Integer
+        Dim eex2, eey2, ffx2, ffy2 As Integer
         Dim hx, hy As Integer
         Dim tx, ty As Integer
-        Dim seil, rx As Integer
-        Dim mx, myy As Integer
-        mx = (ax + bx) / 2
-        myy = (ay + by) / 2
+        Dim kyori, rx As Integer
+        Dim hei, tate As Integer
+        hei = (ax + bx) / 2
+        tate = (ay + by) / 2
         npen.DashPattern = New Single() {4, 4, 4, 4}
-        kaku = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
-        seil = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim d3 As Integer = seil / 7
-        Dim d2 As Integer = seil * 2 / 7
-        Dim d4 As Integer = seil * 3 / 7
-        kaku1 = Math.Abs(Math.Atan2(150, seil) * 180 / Math.PI)
-        kaku2 = Math.Abs(Math.Atan2(170, seil) * 180 / Math.PI)
+        bb = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        kyori = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
+        kaku = Math.Abs(Math.Atan2(150, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(170, kyori) * 180 / Math.PI)
         If syurui = 1 Then
-            ax1 = ax + d3 * Math.Cos((kaku + kaku1 * 1.5) / 180 * Math.PI)
-            ay1 = ay + d3 * Math.Sin((kaku + kaku1 * 1.5) / 180 * Math.PI)
-            ax2 = ax + d2 * Math.Cos((kaku + kaku1 * 1.2) / 180 * Math.PI)
-            ay2 = ay + d2 * Math.Sin((kaku + kaku1 * 1.2) / 180 * Math.PI)
-            ax3 = ax + d4 * Math.Cos((kaku + kaku1 * 1) / 180 * Math.PI)
-            ay3 = ay + d4 * Math.Sin((kaku + kaku1 * 1) / 180 * Math.PI)
-            bx1 = bx + d4 * Math.Cos((180 + kaku - kaku1 * 1) / 180 * Math.PI)
-            by1 = by + d4 * Math.Sin((180 + kaku - kaku1 * 1) / 180 * Math.PI)
-            bx2 = bx + d2 * Math.Cos((180 + kaku - kaku1 * 1.2) / 180 * Math.PI)
-            by2 = by + d2 * Math.Sin((180 + kaku - kaku1 * 1.2) / 180 * Math.PI)
-            bx3 = bx + d3 * Math.Cos((180 + kaku - kaku1 * 1.5) / 180 * Math.PI)
-            by3 = by + d3 * Math.Sin((180 + kaku - kaku1 * 1.5) / 180 * Math.PI)
-            cx2 = ax + d4 * Math.Cos((kaku + kaku2 * 1) / 180 * Math.PI)
-            cy2 = ay + d4 * Math.Sin((kaku + kaku2 * 1) / 180 * Math.PI)
-            cx3 = bx + d4 * Math.Cos((180 + kaku - kaku2 * 1) / 180 * Math.PI)
-            cy3 = by + d4 * Math.Sin((180 + kaku - kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb + kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb + kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb + kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb + kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb + kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb + kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb - kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb - kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb - kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb - kaku * 1.5) / 180 * Math.PI)
+            eex2 = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            eey2 = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            ffx2 = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            ffy2 = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
         Else
-            ax1 = ax + d3 * Math.Cos((kaku - kaku1 * 1.5) / 180 * Math.PI)
-            ay1 = ay + d3 * Math.Sin((kaku - kaku1 * 1.5) / 180 * Math.PI)
-            ax2 = ax + d2 * Math.Cos((kaku - kaku1 * 1.2) / 180 * Math.PI)
-            ay2 = ay + d2 * Math.Sin((kaku - kaku1 * 1.2) / 180 * Math.PI)
-            ax3 = ax + d4 * Math.Cos((kaku - kaku1 * 1) / 180 * Math.PI)
-            ay3 = ay + d4 * Math.Sin((kaku - kaku1 * 1) / 180 * Math.PI)
-            bx1 = bx + d4 * Math.Cos((180 + kaku + kaku1 * 1) / 180 * Math.PI)
-            by1 = by + d4 * Math.Sin((180 + kaku + kaku1 * 1) / 180 * Math.PI)
-            bx2 = bx + d2 * Math.Cos((180 + kaku + kaku1 * 1.2) / 180 * Math.PI)
-            by2 = by + d2 * Math.Sin((180 + kaku + kaku1 * 1.2) / 180 * Math.PI)
-            bx3 = bx + d3 * Math.Cos((180 + kaku + kaku1 * 1.5) / 180 * Math.PI)
-            by3 = by + d3 * Math.Sin((180 + kaku + kaku1 * 1.5) / 180 * Math.PI)
-            cx2 = ax + d4 * Math.Cos((kaku - kaku2 * 1) / 180 * Math.PI)
-            cy2 = ay + d4 * Math.Sin((kaku - kaku2 * 1) / 180 * Math.PI)
-            cx3 = bx + d4 * Math.Cos((180 + kaku + kaku2 * 1) / 180 * Math.PI)
-            cy3 = by + d4 * Math.Sin((180 + kaku + kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb - kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb - kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb - kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb - kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb - kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb - kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb + kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb + kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb + kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb + kaku * 1.5) / 180 * Math.PI)
+            eex2 = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            eey2 = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            ffx2 = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            ffy2 = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
         End If
-        hx = (cx2 + cx3) / 2
-        hy = (cy2 + cy3) / 2
-        If (hx - mx) ^ 2 + (hy - myy) ^ 2 < 1000 Then
-            hx = (hx - mx) * 1.8 + mx
+        hx = (eex2 + ffx2) / 2
+        hy = (eey2 + ffy2) / 2
+        If (hx - hei) ^ 2 + (hy - tate) ^ 2 < 1000 Then
+            hx = (hx - hei) * 1.8 + hei
         End If
         If syurui = 1 Then
             hx = hx - 20
@@ -1035,9 +1035,9 @@ Public Class Form51
                         g.DrawString(sen1, fnt1, Brushes.Black, tx + 5, hy - 12)
                     End If
                 End If
-                Senatailong = seil / bai
+                Senatailong = kyori / bai
             Case 1
-                cst = Math.Round(seil / bai).ToString
+                cst = Math.Round(kyori / bai).ToString
                 If sen Then
                     sen1 = "cm"
                 End If
@@ -1057,7 +1057,7 @@ Public Class Form51
                         g.DrawString(sen1, fnt1, Brushes.Black, hx - L + cst.Length * 15, hy - 12)
                     End If
                 End If
-                Senatailong = seil / bai
+                Senatailong = kyori / bai
             Case 2
                 cst = sh
                 If sen Then
@@ -1162,9 +1162,9 @@ Public Class Form51
                         End If
                     End If
                 End If
-                Senatailong = Math.Round(seil)
+                Senatailong = Math.Round(kyori)
             Case 3
-                cst = Math.Round(seil / bai).ToString
+                cst = Math.Round(kyori / bai).ToString
                 If sen Then
                     sen1 = "cm"
                 End If
@@ -1179,11 +1179,11 @@ Public Class Form51
                         g.DrawString(sen1, fnt1, Brushes.Black, hx - L + cst.Length * 15, hy - 12)
                     End If
                 End If
-                Senatailong = Math.Round(seil)
+                Senatailong = Math.Round(kyori)
         End Select
         If write Then
-            Dim pt As Point() = {New Point(ax, ay), New Point(ax1, ay1), New Point(ax2, ay2), New Point(ax3, ay3),
-                                 New Point(bx1, by1), New Point(bx2, by2), New Point(bx3, by3), New Point(bx, by)}
+            Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ddx, ddy),
+                                 New Point(eex, eey), New Point(ffx, ffy), New Point(ggx, ggy), New Point(bx, by)}
             g.DrawCurve(npen, pt, 0.2)
         End If
     End Function

@@ -676,81 +676,78 @@ Public Class Form61
         g.DrawCurve(pen1b, pt, 0.2)
     End Sub
     ''' <summary>
-    ''' This is the dashed version of senho3, with modes. modori 0 labels sh and returns hr/bai; 1
-    ''' labels the rounded hr/bai and returns it. Mode 2 labels sh, reading "#p/q#" fractions and √,
-    ''' and returns hr in pixels; 3 labels the rounded hr/bai and returns hr. With write False,
-    ''' modes 1 to 3 draw nothing, which the mon routines use to measure lengths. The return value
-    ''' is rounded to Integer.
+    ''' This is the dashed version of senho3, with modes. modori 0 labels sh and returns kyori/bai;
+    ''' 1 labels the rounded kyori/bai and returns it. Mode 2 labels sh, reading "#p/q#" fractions
+    ''' and √, and returns kyori in pixels; 3 labels the rounded kyori/bai and returns kyori. With
+    ''' write False, modes 1 to 3 draw nothing, which the mon routines use to measure lengths. The
+    ''' return value is rounded to Integer.
     ''' </summary>
     Public Function Senatai(ax As Integer, ay As Integer, bx As Integer, by As Integer, bai As Integer, syurui As Integer, sh As String, sen As Boolean, modori As Integer, write As Boolean) As Integer
         '点Ａより点Ｂの方が右上に位置している場合　syurui=1
         '点Ｂより点Ａの方が右上に位置している場合 　syurui=2
-        Dim bk, ssk1, ssk2 As Single
+        Dim bb, kaku, kaku2 As Single
         Dim h, m, n As String
-        Dim bx1, kx1, ky1, kx2, ky2 As Integer
-        Dim tx1, ty1, tx2, tx3, ty3, tx4 As Integer
-        Dim nay As Integer
-        Dim nbx, nby As Integer
-        Dim nhx, nhy As Integer
-        Dim tnax, tnay As Integer
+        Dim aax, bbx, ddx, eex, ffx, ggx, eex2, ffx2 As Integer
+        Dim aay, bby, ddy, eey, ffy, ggy, eey2, ffy2 As Integer
+        Dim hei, tate As Integer
         Dim lx, ly, hw As Integer
         Dim px, rtx, rte As Integer
         Dim gas As Integer
         Dim me1, me2 As String
         Dim fx0, fy0, fmx, fxl, fsx, fkx, fgx, fgb, fga, fox, fq As Integer
-        Dim hr As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim hrr As Integer = hr / 7
-        Dim hrr1 As Integer = hr * 2 / 7
-        Dim hrr2 As Integer = hr * 3 / 7
-        tnax = (ax + bx) / 2
-        tnay = (ay + by) / 2
+        Dim kyori As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
+        hei = (ax + bx) / 2
+        tate = (ay + by) / 2
         ' Dashes and gaps are 4 pen widths, which is 4 px with this 1 px pen.
         npen.DashPattern = New Single() {4, 4, 4, 4}
-        bk = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
-        ssk1 = Math.Abs(Math.Atan2(80, hr) * 180 / Math.PI)
-        ssk2 = Math.Abs(Math.Atan2(110, hr) * 180 / Math.PI)
+        bb = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        kaku = Math.Abs(Math.Atan2(80, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(110, kyori) * 180 / Math.PI)
 
         If syurui = 1 Then
-            tx1 = ax + hrr * Math.Cos((bk + ssk1 * 1.5) / 180 * Math.PI)
-            nay = ay + hrr * Math.Sin((bk + ssk1 * 1.5) / 180 * Math.PI)
-            kx1 = ax + hrr1 * Math.Cos((bk + ssk1 * 1.2) / 180 * Math.PI)
-            ky1 = ay + hrr1 * Math.Sin((bk + ssk1 * 1.2) / 180 * Math.PI)
-            tx2 = ax + hrr2 * Math.Cos((bk + ssk1 * 1) / 180 * Math.PI)
-            nby = ay + hrr2 * Math.Sin((bk + ssk1 * 1) / 180 * Math.PI)
-            nbx = bx + hrr2 * Math.Cos((180 + bk - ssk1 * 1) / 180 * Math.PI)
-            bx1 = by + hrr2 * Math.Sin((180 + bk - ssk1 * 1) / 180 * Math.PI)
-            kx2 = bx + hrr1 * Math.Cos((180 + bk - ssk1 * 1.2) / 180 * Math.PI)
-            ky2 = by + hrr1 * Math.Sin((180 + bk - ssk1 * 1.2) / 180 * Math.PI)
-            tx3 = bx + hrr * Math.Cos((180 + bk - ssk1 * 1.5) / 180 * Math.PI)
-            ty1 = by + hrr * Math.Sin((180 + bk - ssk1 * 1.5) / 180 * Math.PI)
-            tx4 = ax + hrr2 * Math.Cos((bk + ssk2 * 1) / 180 * Math.PI)
-            nhy = ay + hrr2 * Math.Sin((bk + ssk2 * 1) / 180 * Math.PI)
-            nhx = bx + hrr2 * Math.Cos((180 + bk - ssk2 * 1) / 180 * Math.PI)
-            ty3 = by + hrr2 * Math.Sin((180 + bk - ssk2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb + kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb + kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb + kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb + kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb + kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb + kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb - kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb - kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb - kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb - kaku * 1.5) / 180 * Math.PI)
+            eex2 = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            eey2 = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            ffx2 = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            ffy2 = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
         Else
-            tx1 = ax + hrr * Math.Cos((bk - ssk1 * 1.5) / 180 * Math.PI)
-            nay = ay + hrr * Math.Sin((bk - ssk1 * 1.5) / 180 * Math.PI)
-            kx1 = ax + hrr1 * Math.Cos((bk - ssk1 * 1.2) / 180 * Math.PI)
-            ky1 = ay + hrr1 * Math.Sin((bk - ssk1 * 1.2) / 180 * Math.PI)
-            tx2 = ax + hrr2 * Math.Cos((bk - ssk1 * 1) / 180 * Math.PI)
-            nby = ay + hrr2 * Math.Sin((bk - ssk1 * 1) / 180 * Math.PI)
-            nbx = bx + hrr2 * Math.Cos((180 + bk + ssk1 * 1) / 180 * Math.PI)
-            bx1 = by + hrr2 * Math.Sin((180 + bk + ssk1 * 1) / 180 * Math.PI)
-            kx2 = bx + hrr1 * Math.Cos((180 + bk + ssk1 * 1.2) / 180 * Math.PI)
-            ky2 = by + hrr1 * Math.Sin((180 + bk + ssk1 * 1.2) / 180 * Math.PI)
-            tx3 = bx + hrr * Math.Cos((180 + bk + ssk1 * 1.5) / 180 * Math.PI)
-            ty1 = by + hrr * Math.Sin((180 + bk + ssk1 * 1.5) / 180 * Math.PI)
-            tx4 = ax + hrr2 * Math.Cos((bk - ssk2 * 1) / 180 * Math.PI)
-            nhy = ay + hrr2 * Math.Sin((bk - ssk2 * 1) / 180 * Math.PI)
-            nhx = bx + hrr2 * Math.Cos((180 + bk + ssk2 * 1) / 180 * Math.PI)
-            ty3 = by + hrr2 * Math.Sin((180 + bk + ssk2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb - kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb - kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb - kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb - kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb - kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb - kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb + kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb + kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb + kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb + kaku * 1.5) / 180 * Math.PI)
+            eex2 = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            eey2 = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            ffx2 = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            ffy2 = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
         End If
-        lx = (tx4 + nhx) / 2
-        ly = (nhy + ty3) / 2
+        lx = (eex2 + ffx2) / 2
+        ly = (eey2 + ffy2) / 2
         ' If the label point lies within about 31.6 px (√1000) of the segment's midpoint, its
         ' horizontal offset from the midpoint is stretched 1.8 times so the text clears the line.
-        If (lx - tnax) ^ 2 + (ly - tnay) ^ 2 < 1000 Then
-            lx = (lx - tnax) * 1.8 + tnax
+        If (lx - hei) ^ 2 + (ly - tate) ^ 2 < 1000 Then
+            lx = (lx - hei) * 1.8 + hei
         End If
         ' Moves the label a further 10 px, left for syurui 1 and right for syurui 2.
         If syurui = 1 Then
@@ -801,9 +798,9 @@ Public Class Form61
                         g.DrawString(h, fnt1, Brushes.Black, px + 5, ly - 12)
                     End If
                 End If
-                Senatai = (hr) / bai
+                Senatai = (kyori) / bai
             Case 1
-                m = Math.Round(hr / bai).ToString
+                m = Math.Round(kyori / bai).ToString
                 If sen = True Then h = "cm"
                 n = m & h
                 hw = n.Length / 2 * 15
@@ -821,7 +818,7 @@ Public Class Form61
                         g.DrawString(h, fnt1, Brushes.Black, lx - hw + m.Length * 15, ly - 12)
                     End If
                 End If
-                Senatai = (hr) / bai
+                Senatai = (kyori) / bai
             Case 2
                 m = sh
                 If sen = True Then h = "cm"
@@ -925,9 +922,9 @@ Public Class Form61
                         End If
                     End If
                 End If
-                Senatai = (hr)
+                Senatai = (kyori)
             Case 3
-                m = Math.Round(hr / bai).ToString
+                m = Math.Round(kyori / bai).ToString
                 If sen = True Then h = "cm"
                 n = m & h
                 hw = n.Length / 2 * 15
@@ -940,85 +937,82 @@ Public Class Form61
                         g.DrawString(h, fnt1, Brushes.Black, lx - hw + m.Length * 15, ly - 12)
                     End If
                 End If
-                Senatai = (hr)
+                Senatai = (kyori)
         End Select
         If write = True Then
-            Dim pt As Point() = {New Point(ax, ay), New Point(tx1, nay), New Point(kx1, ky1), New Point(tx2, nby),
-                                 New Point(nbx, bx1), New Point(kx2, ky2), New Point(tx3, ty1), New Point(bx, by)}
+            Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ddx, ddy),
+                                 New Point(eex, eey), New Point(ffx, ffy), New Point(ggx, ggy), New Point(bx, by)}
             g.DrawCurve(npen, pt, 0.2)
         End If
     End Function
     ''' <summary>
-    ''' Same as Senatai, but with a wider bow (angles from 150/hr and 170/hr instead of 80/hr and
-    ''' 110/hr) and a 20 px side shift instead of 10.
+    ''' Same as Senatai, but with a wider bow (angles from 150/kyori and 170/kyori instead of
+    ''' 80/kyori and 110/kyori) and a 20 px side shift instead of 10.
     ''' </summary>
     Public Function Senatailong(ax As Integer, ay As Integer, bx As Integer, by As Integer, bai As Integer, syurui As Integer, sh As String, sen As Boolean, modori As Integer, write As Boolean) As Integer
         '点Ａより点Ｂの方が右上に位置している場合　syurui=1
         '点Ｂより点Ａの方が右上に位置している場合 　syurui=2
-        Dim bk, ssk1, ssk2 As Single
+        Dim bb, kaku, kaku2 As Single
         Dim h, m, n As String
-        Dim bx1, kx1, ky1, kx2, ky2 As Integer
-        Dim tx1, ty1, tx2, tx3, ty3, tx4 As Integer
-        Dim nay As Integer
-        Dim nbx, nby As Integer
-        Dim nhx, nhy As Integer
-        Dim tnax, tnay As Integer
+        Dim aax, bbx, ddx, eex, ffx, ggx, eex2, ffx2 As Integer
+        Dim aay, bby, ddy, eey, ffy, ggy, eey2, ffy2 As Integer
+        Dim hei, tate As Integer
         Dim lx, ly, hw As Integer
         Dim px, rtx, rte As Integer
         Dim gas As Integer
         Dim me1, me2 As String
         Dim fx0, fy0, fmx, fxl, fsx, fkx, fgx, fgb, fga, fox, fq As Integer
-        Dim hr As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim hrr As Integer = hr / 7
-        Dim hrr1 As Integer = hr * 2 / 7
-        Dim hrr2 As Integer = hr * 3 / 7
-        tnax = (ax + bx) / 2
-        tnay = (ay + by) / 2
+        Dim kyori As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
+        hei = (ax + bx) / 2
+        tate = (ay + by) / 2
         npen.DashPattern = New Single() {4, 4, 4, 4}
-        bk = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
-        ' For hr = 280, ssk1 ≈ 28.2° and ssk2 ≈ 31.3°.
-        ssk1 = Math.Abs(Math.Atan2(150, hr) * 180 / Math.PI)
-        ssk2 = Math.Abs(Math.Atan2(170, hr) * 180 / Math.PI)
+        bb = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        ' For kyori = 280, kaku ≈ 28.2° and kaku2 ≈ 31.3°.
+        kaku = Math.Abs(Math.Atan2(150, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(170, kyori) * 180 / Math.PI)
 
         If syurui = 1 Then
-            tx1 = ax + hrr * Math.Cos((bk + ssk1 * 1.5) / 180 * Math.PI)
-            nay = ay + hrr * Math.Sin((bk + ssk1 * 1.5) / 180 * Math.PI)
-            kx1 = ax + hrr1 * Math.Cos((bk + ssk1 * 1.2) / 180 * Math.PI)
-            ky1 = ay + hrr1 * Math.Sin((bk + ssk1 * 1.2) / 180 * Math.PI)
-            tx2 = ax + hrr2 * Math.Cos((bk + ssk1 * 1) / 180 * Math.PI)
-            nby = ay + hrr2 * Math.Sin((bk + ssk1 * 1) / 180 * Math.PI)
-            nbx = bx + hrr2 * Math.Cos((180 + bk - ssk1 * 1) / 180 * Math.PI)
-            bx1 = by + hrr2 * Math.Sin((180 + bk - ssk1 * 1) / 180 * Math.PI)
-            kx2 = bx + hrr1 * Math.Cos((180 + bk - ssk1 * 1.2) / 180 * Math.PI)
-            ky2 = by + hrr1 * Math.Sin((180 + bk - ssk1 * 1.2) / 180 * Math.PI)
-            tx3 = bx + hrr * Math.Cos((180 + bk - ssk1 * 1.5) / 180 * Math.PI)
-            ty1 = by + hrr * Math.Sin((180 + bk - ssk1 * 1.5) / 180 * Math.PI)
-            tx4 = ax + hrr2 * Math.Cos((bk + ssk2 * 1) / 180 * Math.PI)
-            nhy = ay + hrr2 * Math.Sin((bk + ssk2 * 1) / 180 * Math.PI)
-            nhx = bx + hrr2 * Math.Cos((180 + bk - ssk2 * 1) / 180 * Math.PI)
-            ty3 = by + hrr2 * Math.Sin((180 + bk - ssk2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb + kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb + kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb + kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb + kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb + kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb + kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb - kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb - kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb - kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb - kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb - kaku * 1.5) / 180 * Math.PI)
+            eex2 = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            eey2 = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            ffx2 = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            ffy2 = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
         Else
-            tx1 = ax + hrr * Math.Cos((bk - ssk1 * 1.5) / 180 * Math.PI)
-            nay = ay + hrr * Math.Sin((bk - ssk1 * 1.5) / 180 * Math.PI)
-            kx1 = ax + hrr1 * Math.Cos((bk - ssk1 * 1.2) / 180 * Math.PI)
-            ky1 = ay + hrr1 * Math.Sin((bk - ssk1 * 1.2) / 180 * Math.PI)
-            tx2 = ax + hrr2 * Math.Cos((bk - ssk1 * 1) / 180 * Math.PI)
-            nby = ay + hrr2 * Math.Sin((bk - ssk1 * 1) / 180 * Math.PI)
-            nbx = bx + hrr2 * Math.Cos((180 + bk + ssk1 * 1) / 180 * Math.PI)
-            bx1 = by + hrr2 * Math.Sin((180 + bk + ssk1 * 1) / 180 * Math.PI)
-            kx2 = bx + hrr1 * Math.Cos((180 + bk + ssk1 * 1.2) / 180 * Math.PI)
-            ky2 = by + hrr1 * Math.Sin((180 + bk + ssk1 * 1.2) / 180 * Math.PI)
-            tx3 = bx + hrr * Math.Cos((180 + bk + ssk1 * 1.5) / 180 * Math.PI)
-            ty1 = by + hrr * Math.Sin((180 + bk + ssk1 * 1.5) / 180 * Math.PI)
-            tx4 = ax + hrr2 * Math.Cos((bk - ssk2 * 1) / 180 * Math.PI)
-            nhy = ay + hrr2 * Math.Sin((bk - ssk2 * 1) / 180 * Math.PI)
-            nhx = bx + hrr2 * Math.Cos((180 + bk + ssk2 * 1) / 180 * Math.PI)
-            ty3 = by + hrr2 * Math.Sin((180 + bk + ssk2 * 1) / 180 * Math.PI)
+            aax = ax + kyori5 * Math.Cos((bb - kaku * 1.5) / 180 * Math.PI)
+            aay = ay + kyori5 * Math.Sin((bb - kaku * 1.5) / 180 * Math.PI)
+            bbx = ax + kyori4 * Math.Cos((bb - kaku * 1.2) / 180 * Math.PI)
+            bby = ay + kyori4 * Math.Sin((bb - kaku * 1.2) / 180 * Math.PI)
+            ddx = ax + kyori3 * Math.Cos((bb - kaku * 1) / 180 * Math.PI)
+            ddy = ay + kyori3 * Math.Sin((bb - kaku * 1) / 180 * Math.PI)
+            eex = bx + kyori3 * Math.Cos((180 + bb + kaku * 1) / 180 * Math.PI)
+            eey = by + kyori3 * Math.Sin((180 + bb + kaku * 1) / 180 * Math.PI)
+            ffx = bx + kyori4 * Math.Cos((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ffy = by + kyori4 * Math.Sin((180 + bb + kaku * 1.2) / 180 * Math.PI)
+            ggx = bx + kyori5 * Math.Cos((180 + bb + kaku * 1.5) / 180 * Math.PI)
+            ggy = by + kyori5 * Math.Sin((180 + bb + kaku * 1.5) / 180 * Math.PI)
+            eex2 = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            eey2 = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            ffx2 = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            ffy2 = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
         End If
-        lx = (tx4 + nhx) / 2
-        ly = (nhy + ty3) / 2
-        If (lx - tnax) ^ 2 + (ly - tnay) ^ 2 < 1000 Then
-            lx = (lx - tnax) * 1.8 + tnax
+        lx = (eex2 + ffx2) / 2
+        ly = (eey2 + ffy2) / 2
+        If (lx - hei) ^ 2 + (ly - tate) ^ 2 < 1000 Then
+            lx = (lx - hei) * 1.8 + hei
         End If
         If syurui = 1 Then
             lx -= 20
@@ -1064,9 +1058,9 @@ Public Class Form61
                         g.DrawString(h, fnt1, Brushes.Black, px + 5, ly - 12)
                     End If
                 End If
-                Senatailong = (hr) / bai
+                Senatailong = (kyori) / bai
             Case 1
-                m = Math.Round(hr / bai).ToString
+                m = Math.Round(kyori / bai).ToString
                 If sen = True Then h = "cm"
                 n = m & h
                 hw = n.Length / 2 * 15
@@ -1084,7 +1078,7 @@ Public Class Form61
                         g.DrawString(h, fnt1, Brushes.Black, lx - hw + m.Length * 15, ly - 12)
                     End If
                 End If
-                Senatailong = (hr) / bai
+                Senatailong = (kyori) / bai
             Case 2
                 m = sh
                 If sen = True Then h = "cm"
@@ -1185,9 +1179,9 @@ Public Class Form61
                         End If
                     End If
                 End If
-                Senatailong = (hr)
+                Senatailong = (kyori)
             Case 3
-                m = Math.Round(hr / bai).ToString
+                m = Math.Round(kyori / bai).ToString
                 If sen = True Then h = "cm"
                 n = m & h
                 hw = n.Length / 2 * 15
@@ -1200,11 +1194,11 @@ Public Class Form61
                         g.DrawString(h, fnt1, Brushes.Black, lx - hw + m.Length * 15, ly - 12)
                     End If
                 End If
-                Senatailong = (hr)
+                Senatailong = (kyori)
         End Select
         If write = True Then
-            Dim pt As Point() = {New Point(ax, ay), New Point(tx1, nay), New Point(kx1, ky1), New Point(tx2, nby),
-                                 New Point(nbx, bx1), New Point(kx2, ky2), New Point(tx3, ty1), New Point(bx, by)}
+            Dim pt As Point() = {New Point(ax, ay), New Point(aax, aay), New Point(bbx, bby), New Point(ddx, ddy),
+                                 New Point(eex, eey), New Point(ffx, ffy), New Point(ggx, ggy), New Point(bx, by)}
             g.DrawCurve(npen, pt, 0.2)
         End If
     End Function
