@@ -1412,23 +1412,23 @@ Public Class Form21
     ''' by 90 gives (0, 10).
     ''' </summary>
     Function Tenkaiten(cx As Integer, cy As Integer, xx As Integer, yy As Integer, an As Single) As Integer()
-        Dim xxx As Integer
-        Dim yyy As Integer
-        Dim sita As Single
-        Dim syame As Integer
-        Dim syamey As Integer
+        Dim xw As Integer
+        Dim yw As Integer
+        Dim ra As Single
+        Dim xz As Integer
+        Dim yz As Integer
         Dim tenkai(2) As Integer
 
-        sita = an / 180 * Math.PI
+        ra = an / 180 * Math.PI
 
-        syame = xx - cx
-        syamey = yy - cy
+        xz = xx - cx
+        yz = yy - cy
 
-        xxx = cx + syame * Math.Cos(sita) - syamey * Math.Sin(sita)
-        yyy = cy + syame * Math.Sin(sita) + syamey * Math.Cos(sita)
+        xw = cx + xz * Math.Cos(ra) - yz * Math.Sin(ra)
+        yw = cy + xz * Math.Sin(ra) + yz * Math.Cos(ra)
 
-        tenkai(1) = xxx
-        tenkai(2) = yyy
+        tenkai(1) = xw
+        tenkai(2) = yw
 
         Return tenkai
     End Function

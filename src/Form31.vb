@@ -684,24 +684,24 @@ Public Class Form31
             kotae1 = kotae1 + kotae
             ' Centres the text at 15 px per character. The Double result is rounded into the
             ' Integer, so 3 characters give 22.5 and then 22.
-            Dim ly As Integer = (kotae1.Length) / 2 * 15
+            Dim mo2 As Integer = (kotae1.Length) / 2 * 15
             ' Under binary string comparison "{" is the character after "z", so this test catches
             ' text that starts with a lowercase letter, such as "x", and draws it in italic.
             If kotae1 >= "a" And kotae1 < "{" Then
-                g.DrawString(kotae1, fntcc, Brushes.Black, (rxx - ly), (ryy - 20))
+                g.DrawString(kotae1, fntcc, Brushes.Black, (rxx - mo2), (ryy - 20))
             Else
-                g.DrawString(kotae1, fnt1, Brushes.Black, (rxx - ly), (ryy - 12))
+                g.DrawString(kotae1, fnt1, Brushes.Black, (rxx - mo2), (ryy - 12))
             End If
 
         Else
             kotae1 = sh
             If sen = True Then kotae = "cm"
             kotae1 = kotae1 + kotae
-            Dim ly As Integer = (kotae1.Length) / 2 * 15
+            Dim mo2 As Integer = (kotae1.Length) / 2 * 15
             If kotae1 >= "a" And kotae1 < "{" Then
-                g.DrawString(kotae1, fntcc, Brushes.Black, (rxx - ly), (ryy - 20))
+                g.DrawString(kotae1, fntcc, Brushes.Black, (rxx - mo2), (ryy - 20))
             Else
-                g.DrawString(kotae1, fnt1, Brushes.Black, (rxx - ly), (ryy - 12))
+                g.DrawString(kotae1, fnt1, Brushes.Black, (rxx - mo2), (ryy - 12))
             End If
 
         End If

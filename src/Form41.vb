@@ -1875,39 +1875,39 @@ Public Class Form41
         ' kept. xturn and yturn do the same around the x and y axes. Results are rounded to whole
         ' units.
         Dim kxx, kyy, kzz As Integer
-        Dim xxx(3) As Integer
+        Dim tyo(3) As Integer
         kxx = xx0 + (xx - xx0) * Math.Cos(an * Math.PI / 180) - (yy - yy0) * Math.Sin(an * Math.PI / 180)
         kyy = yy0 + (xx - xx0) * Math.Sin(an * Math.PI / 180) + (yy - yy0) * Math.Cos(an * Math.PI / 180)
         kzz = zz
 
-        xxx(1) = kxx
-        xxx(2) = kyy
-        xxx(3) = kzz
-        Return xxx
+        tyo(1) = kxx
+        tyo(2) = kyy
+        tyo(3) = kzz
+        Return tyo
     End Function
     Public Function xturn(xx0 As Integer, yy0 As Integer, zz0 As Integer, xx As Integer, yy As Integer,
                           zz As Integer, an As Integer) As Integer()
         Dim kxx, kyy, kzz As Integer
-        Dim xxx(3) As Integer
+        Dim tyo(3) As Integer
         kyy = yy0 + (yy - yy0) * Math.Cos(an * Math.PI / 180) - (zz - zz0) * Math.Sin(an * Math.PI / 180)
         kzz = zz0 + (yy - yy0) * Math.Sin(an * Math.PI / 180) + (zz - zz0) * Math.Cos(an * Math.PI / 180)
         kxx = xx
-        xxx(1) = kxx
-        xxx(2) = kyy
-        xxx(3) = kzz
-        Return xxx
+        tyo(1) = kxx
+        tyo(2) = kyy
+        tyo(3) = kzz
+        Return tyo
     End Function
     Public Function yturn(xx0 As Integer, yy0 As Integer, zz0 As Integer, xx As Integer, yy As Integer,
                           zz As Integer, an As Integer) As Integer()
         Dim kxx, kyy, kzz As Integer
-        Dim xxx(3) As Integer
+        Dim tyo(3) As Integer
         kxx = xx0 + (xx - xx0) * Math.Cos(an * Math.PI / 180) + (zz - zz0) * Math.Sin(an * Math.PI / 180)
         kzz = zz0 - (xx - xx0) * Math.Sin(an * Math.PI / 180) + (zz - zz0) * Math.Cos(an * Math.PI / 180)
         kyy = yy
-        xxx(1) = kxx
-        xxx(2) = kyy
-        xxx(3) = kzz
-        Return xxx
+        tyo(1) = kxx
+        tyo(2) = kyy
+        tyo(3) = kzz
+        Return tyo
     End Function
     Public Function Turn(xx0 As Integer, yy0 As Integer, zz0 As Integer, xx As Integer, yy As Integer,
                          zz As Integer, a1 As Integer, a2 As Integer, a3 As Integer) As Integer()

@@ -1265,13 +1265,13 @@ Public Class Form51
     Public Function Tenkaiten(cx As Integer, cy As Integer, xx As Integer, yy As Integer, an As Single) As Integer()
         Dim dx, dy As Integer
         Dim syuturyoku(2) As Integer
-        Dim sita As Single
-        sita = an / 180 * Math.PI
+        Dim ra As Single
+        ra = an / 180 * Math.PI
         Dim sx, sy As Integer
         sx = xx - cx
         sy = yy - cy
-        dx = cx + sx * Math.Cos(sita) - sy * Math.Sin(sita)
-        dy = cy + sx * Math.Sin(sita) + sy * Math.Cos(sita)
+        dx = cx + sx * Math.Cos(ra) - sy * Math.Sin(ra)
+        dy = cy + sx * Math.Sin(ra) + sy * Math.Cos(ra)
         syuturyoku(1) = dx
         syuturyoku(2) = dy
         Return syuturyoku

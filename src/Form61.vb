@@ -1760,18 +1760,18 @@ Public Class Form61
     ''' as whole degrees.
     ''' </summary>
     Public Sub rkaku3(fx1 As Integer, fy1 As Integer, fx2 As Integer, fy2 As Integer, fx3 As Integer, fy3 As Integer)
-        Dim hr As Integer = 20
-        Dim bk, ak2, bx1, by1, bx2, by2, ax2, ay2 As Integer
-        bk = Math.Atan2(fy1 - fy2, fx1 - fx2) * 180 / Math.PI
-        ak2 = Math.Atan2(fy3 - fy2, fx3 - fx2) * 180 / Math.PI
-        bx1 = fx2 + hr * Math.Cos(bk / 180 * Math.PI)
-        by1 = fy2 + hr * Math.Sin(bk / 180 * Math.PI)
-        ax2 = fx2 + hr * Math.Cos(ak2 / 180 * Math.PI)
-        ay2 = fy2 + hr * Math.Sin(ak2 / 180 * Math.PI)
-        bx2 = bx1 + ax2 - fx2
-        by2 = by1 + ay2 - fy2
-        g.DrawLine(pen1b, bx1, by1, bx2, by2)
-        g.DrawLine(pen1b, ax2, ay2, bx2, by2)
+        Dim hosu As Integer = 20
+        Dim an1, an2, xx1, yy1, xx2, yy2, xx3, yy3 As Integer
+        an1 = Math.Atan2(fy1 - fy2, fx1 - fx2) * 180 / Math.PI
+        an2 = Math.Atan2(fy3 - fy2, fx3 - fx2) * 180 / Math.PI
+        xx1 = fx2 + hosu * Math.Cos(an1 / 180 * Math.PI)
+        yy1 = fy2 + hosu * Math.Sin(an1 / 180 * Math.PI)
+        xx2 = fx2 + hosu * Math.Cos(an2 / 180 * Math.PI)
+        yy2 = fy2 + hosu * Math.Sin(an2 / 180 * Math.PI)
+        xx3 = xx1 + xx2 - fx2
+        yy3 = yy1 + yy2 - fy2
+        g.DrawLine(pen1b, xx1, yy1, xx3, yy3)
+        g.DrawLine(pen1b, xx2, yy2, xx3, yy3)
     End Sub
     ''' <summary>
     ''' Rotates (xx, yy, zz) about the z axis through (xx0, yy0, zz0) by an degrees, leaving z
