@@ -1311,97 +1311,97 @@ Public Class Form21
     ''' This is before the √1000 stretch and the 20 px shift that Senatailong applies afterwards.
     ''' </summary>
     Function Senlonghyouji(ax As Integer, ay As Integer, bx As Integer, by As Integer, syurui As Integer) As Integer()
-        Dim wax As Integer = (ax + bx) / 2
-        Dim way As Integer = (ay + by) / 2
-        Dim dointen As Single = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        Dim hei As Integer = (ax + bx) / 2
+        Dim tate As Integer = (ay + by) / 2
+        Dim bb As Single = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
         Dim mozi As String
         Dim hh As String = ""
-        Dim hyouziX, hyouziY, c1x, c2x, c3x, dc1x, dc2x, dc3x, c1y, c2y, c3y, dc1y, dc2y, dc3y, xwasi, yyasi As Integer
-        Dim rentyoku As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim tti As Integer = rentyoku / 7
-        Dim tti2 As Integer = rentyoku * 2 / 7
-        Dim tti3 As Integer = rentyoku * 3 / 7
-        Dim ka As Single = Math.Abs(Math.Atan2(150, rentyoku) * 180 / Math.PI)
-        Dim ka2 As Single = Math.Abs(Math.Atan2(170, rentyoku) * 180 / Math.PI)
+        Dim hyouziX, hyouziY, c1x, c2x, c3x, dc1x, dc2x, dc3x, c1y, c2y, c3y, dc1y, dc2y, dc3y, ccx, ccy As Integer
+        Dim kyori As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
+        Dim kaku As Single = Math.Abs(Math.Atan2(150, kyori) * 180 / Math.PI)
+        Dim kaku2 As Single = Math.Abs(Math.Atan2(170, kyori) * 180 / Math.PI)
 
         If syurui = 1 Then
-            Dim x1sita As Integer = ax + tti3 * Math.Cos((dointen + ka2 * 1) / 180 * Math.PI)
-            Dim y1sita As Integer = ay + tti3 * Math.Sin((dointen + ka2 * 1) / 180 * Math.PI)
+            Dim aax As Integer = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            Dim aay As Integer = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
 
-            Dim x2sita As Integer = bx + tti3 * Math.Cos((180 + dointen - ka2 * 1) / 180 * Math.PI)
-            Dim y2sita As Integer = by + tti3 * Math.Sin((180 + dointen - ka2 * 1) / 180 * Math.PI)
+            Dim bbx As Integer = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            Dim bby As Integer = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
 
 
-            xwasi = (x1sita + x2sita) / 2
-            yyasi = (y1sita + y2sita) / 2
+            ccx = (aax + bbx) / 2
+            ccy = (aay + bby) / 2
 
 
         Else
-            Dim x1sita As Integer = ax + tti3 * Math.Cos((dointen - ka2 * 1) / 180 * Math.PI)
-            Dim y1sita As Integer = ay + tti3 * Math.Sin((dointen - ka2 * 1) / 180 * Math.PI)
+            Dim aax As Integer = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            Dim aay As Integer = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
 
-            Dim x2sita As Integer = bx + tti3 * Math.Cos((180 + dointen + ka2 * 1) / 180 * Math.PI)
-            Dim y2sita As Integer = by + tti3 * Math.Sin((180 + dointen + ka2 * 1) / 180 * Math.PI)
+            Dim bbx As Integer = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            Dim bby As Integer = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
 
 
-            xwasi = (x1sita + x2sita) / 2
-            yyasi = (y1sita + y2sita) / 2
+            ccx = (aax + bbx) / 2
+            ccy = (aay + bby) / 2
 
 
         End If
 
         Dim kou(2) As Integer
-        kou(1) = xwasi
-        kou(2) = yyasi
+        kou(1) = ccx
+        kou(2) = ccy
         Return kou
     End Function
     ''' <summary>
-    ''' Label anchor for Senatai's curve, computed with ka2 from 110. As in Senlonghyouji, the
+    ''' Label anchor for Senatai's curve, computed with kaku2 from 110. As in Senlonghyouji, the
     ''' stretch and the 20 px shift are not applied.
     ''' </summary>
     Function Senhyouji(ax As Integer, ay As Integer, bx As Integer, by As Integer, syurui As Integer) As Integer()
-        Dim wax As Integer = (ax + bx) / 2
-        Dim way As Integer = (ay + by) / 2
-        Dim dointen As Single = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        Dim hei As Integer = (ax + bx) / 2
+        Dim tate As Integer = (ay + by) / 2
+        Dim bb As Single = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
         Dim mozi As String
         Dim hh As String = ""
-        Dim hyouziX, hyouziY, c1x, c2x, c3x, dc1x, dc2x, dc3x, c1y, c2y, c3y, dc1y, dc2y, dc3y, xwasi, yyasi As Integer
-        Dim rentyoku As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim tti As Integer = rentyoku / 7
-        Dim tti2 As Integer = rentyoku * 2 / 7
-        Dim tti3 As Integer = rentyoku * 3 / 7
-        Dim ka As Single = Math.Abs(Math.Atan2(80, rentyoku) * 180 / Math.PI)
-        Dim ka2 As Single = Math.Abs(Math.Atan2(110, rentyoku) * 180 / Math.PI)
+        Dim hyouziX, hyouziY, c1x, c2x, c3x, dc1x, dc2x, dc3x, c1y, c2y, c3y, dc1y, dc2y, dc3y, ccx, ccy As Integer
+        Dim kyori As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
+        Dim kaku As Single = Math.Abs(Math.Atan2(80, kyori) * 180 / Math.PI)
+        Dim kaku2 As Single = Math.Abs(Math.Atan2(110, kyori) * 180 / Math.PI)
 
         If syurui = 1 Then
-            Dim x1sita As Integer = ax + tti3 * Math.Cos((dointen + ka2 * 1) / 180 * Math.PI)
-            Dim y1sita As Integer = ay + tti3 * Math.Sin((dointen + ka2 * 1) / 180 * Math.PI)
+            Dim aax As Integer = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            Dim aay As Integer = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
 
-            Dim x2sita As Integer = bx + tti3 * Math.Cos((180 + dointen - ka2 * 1) / 180 * Math.PI)
-            Dim y2sita As Integer = by + tti3 * Math.Sin((180 + dointen - ka2 * 1) / 180 * Math.PI)
+            Dim bbx As Integer = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            Dim bby As Integer = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
 
 
-            xwasi = (x1sita + x2sita) / 2
-            yyasi = (y1sita + y2sita) / 2
+            ccx = (aax + bbx) / 2
+            ccy = (aay + bby) / 2
 
 
         Else
-            Dim x1sita As Integer = ax + tti3 * Math.Cos((dointen - ka2 * 1) / 180 * Math.PI)
-            Dim y1sita As Integer = ay + tti3 * Math.Sin((dointen - ka2 * 1) / 180 * Math.PI)
+            Dim aax As Integer = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            Dim aay As Integer = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
 
-            Dim x2sita As Integer = bx + tti3 * Math.Cos((180 + dointen + ka2 * 1) / 180 * Math.PI)
-            Dim y2sita As Integer = by + tti3 * Math.Sin((180 + dointen + ka2 * 1) / 180 * Math.PI)
+            Dim bbx As Integer = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            Dim bby As Integer = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
 
 
-            xwasi = (x1sita + x2sita) / 2
-            yyasi = (y1sita + y2sita) / 2
+            ccx = (aax + bbx) / 2
+            ccy = (aay + bby) / 2
 
 
         End If
 
         Dim kou(2) As Integer
-        kou(1) = xwasi
-        kou(2) = yyasi
+        kou(1) = ccx
+        kou(2) = ccy
         Return kou
     End Function
 

@@ -1277,41 +1277,41 @@ Public Class Form41
     ''' </summary>
     Public Function Senlonghyouji(ax As Integer, ay As Integer, bx As Integer, by As Integer,
                                   syurui As Integer) As Integer()
-        Dim kaku As Single '直線ABと直線x軸の角度を求める
-        Dim kaku1 As Single
+        Dim bb As Single '直線ABと直線x軸の角度を求める
+        Dim kaku As Single
         Dim kaku2 As Single
-        Dim mx1, my1 As Integer
+        Dim hei, tate As Integer
 
 
-        Dim mmx, mmy As Integer
-        Dim bx12, by12 As Integer
-        Dim nbun, nbun1, nbun2, nbun3 As Integer
+        Dim aax, aay As Integer
+        Dim bbx, bby As Integer
+        Dim kyori, kyori5, kyori4, kyori3 As Integer
         Dim kekka(2) As Integer
-        mx1 = (ax + bx) / 2
-        my1 = (ay + by) / 2
-        kaku = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        hei = (ax + bx) / 2
+        tate = (ay + by) / 2
+        bb = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
 
-        nbun = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        nbun1 = nbun / 7
-        nbun2 = nbun * 2 / 7
-        nbun3 = nbun * 3 / 7
+        kyori = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        kyori5 = kyori / 7
+        kyori4 = kyori * 2 / 7
+        kyori3 = kyori * 3 / 7
 
-        kaku1 = Math.Abs(Math.Atan2(150, nbun) * 180 / Math.PI)
-        kaku2 = Math.Abs(Math.Atan2(170, nbun) * 180 / Math.PI)
+        kaku = Math.Abs(Math.Atan2(150, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(170, kyori) * 180 / Math.PI)
         If syurui = 1 Then
 
-            mmx = ax + nbun3 * Math.Cos((kaku + kaku2 * 1) / 180 * Math.PI)
-            mmy = ay + nbun3 * Math.Sin((kaku + kaku2 * 1) / 180 * Math.PI)
-            bx12 = bx + nbun3 * Math.Cos((180 + kaku - kaku2 * 1) / 180 * Math.PI)
-            by12 = by + nbun3 * Math.Sin((180 + kaku - kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            aay = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            bbx = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            bby = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
         Else
-            mmx = ax + nbun3 * Math.Cos((kaku - kaku2 * 1) / 180 * Math.PI)
-            mmy = ay + nbun3 * Math.Sin((kaku - kaku2 * 1) / 180 * Math.PI)
-            bx12 = bx + nbun3 * Math.Cos((180 + kaku + kaku2 * 1) / 180 * Math.PI)
-            by12 = by + nbun3 * Math.Sin((180 + kaku + kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            aay = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            bbx = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            bby = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
         End If
-        kekka(1) = (mmx + bx12) / 2
-        kekka(2) = (mmy + by12) / 2
+        kekka(1) = (aax + bbx) / 2
+        kekka(2) = (aay + bby) / 2
         Return kekka
     End Function
     ''' <summary>
@@ -1319,40 +1319,40 @@ Public Class Form41
     ''' </summary>
     Public Function Senhyouji(ax As Integer, ay As Integer, bx As Integer, by As Integer,
                                   syurui As Integer) As Integer()
-        Dim kaku As Single '直線ABと直線x軸の角度を求める
-        Dim kaku1 As Single
+        Dim bb As Single '直線ABと直線x軸の角度を求める
+        Dim kaku As Single
         Dim kaku2 As Single
-        Dim mx1, my1 As Integer
+        Dim hei, tate As Integer
 
-        Dim mmx, mmy As Integer
-        Dim bx12, by12 As Integer
-        Dim nbun, nbun1, nbun2, nbun3 As Integer
+        Dim aax, aay As Integer
+        Dim bbx, bby As Integer
+        Dim kyori, kyori5, kyori4, kyori3 As Integer
         Dim kekka(2) As Integer
-        mx1 = (ax + bx) / 2
-        my1 = (ay + by) / 2
-        kaku = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        hei = (ax + bx) / 2
+        tate = (ay + by) / 2
+        bb = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
 
-        nbun = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        nbun1 = nbun / 7
-        nbun2 = nbun * 2 / 7
-        nbun3 = nbun * 3 / 7
+        kyori = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        kyori5 = kyori / 7
+        kyori4 = kyori * 2 / 7
+        kyori3 = kyori * 3 / 7
 
-        kaku1 = Math.Abs(Math.Atan2(80, nbun) * 180 / Math.PI)
-        kaku2 = Math.Abs(Math.Atan2(110, nbun) * 180 / Math.PI)
+        kaku = Math.Abs(Math.Atan2(80, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(110, kyori) * 180 / Math.PI)
         If syurui = 1 Then
 
-            mmx = ax + nbun3 * Math.Cos((kaku + kaku2 * 1) / 180 * Math.PI)
-            mmy = ay + nbun3 * Math.Sin((kaku + kaku2 * 1) / 180 * Math.PI)
-            bx12 = bx + nbun3 * Math.Cos((180 + kaku - kaku2 * 1) / 180 * Math.PI)
-            by12 = by + nbun3 * Math.Sin((180 + kaku - kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            aay = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            bbx = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            bby = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
         Else
-            mmx = ax + nbun3 * Math.Cos((kaku - kaku2 * 1) / 180 * Math.PI)
-            mmy = ay + nbun3 * Math.Sin((kaku - kaku2 * 1) / 180 * Math.PI)
-            bx12 = bx + nbun3 * Math.Cos((180 + kaku + kaku2 * 1) / 180 * Math.PI)
-            by12 = by + nbun3 * Math.Sin((180 + kaku + kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            aay = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            bbx = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            bby = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
         End If
-        kekka(1) = (mmx + bx12) / 2
-        kekka(2) = (mmy + by12) / 2
+        kekka(1) = (aax + bbx) / 2
+        kekka(2) = (aay + bby) / 2
         Return kekka
     End Function
     ''' <summary>

@@ -1192,34 +1192,34 @@ Public Class Form51
     ''' stretch or side shifts.
     ''' </summary>
     Function Senlonghyouji(ax As Integer, ay As Integer, bx As Integer, by As Integer, syurui As Integer) As Integer()
-        Dim kaku, kaku1, kaku2 As Single
-        Dim ax3, ay3, bx3, by3, mx, myy, seil, d3, d2, d4 As Integer
-        Dim hx, hy As Integer
+        Dim bb, kaku, kaku2 As Single
+        Dim aax, aay, bbx, bby, hei, tate, kyori, kyori5, kyori4, kyori3 As Integer
+        Dim ccx, ccy As Integer
         Dim syuturyoku(2) As Integer
-        mx = (ax + bx) / 2
-        myy = (ay + by) / 2
-        kaku = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
-        seil = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        d3 = seil / 7
-        d2 = seil * 2 / 7
-        d4 = seil * 3 / 7
-        kaku1 = Math.Abs(Math.Atan2(150, seil) * 180 / Math.PI)
-        kaku2 = Math.Abs(Math.Atan2(170, seil) * 180 / Math.PI)
+        hei = (ax + bx) / 2
+        tate = (ay + by) / 2
+        bb = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        kyori = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        kyori5 = kyori / 7
+        kyori4 = kyori * 2 / 7
+        kyori3 = kyori * 3 / 7
+        kaku = Math.Abs(Math.Atan2(150, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(170, kyori) * 180 / Math.PI)
         If syurui = 1 Then
-            ax3 = ax + d4 * Math.Cos((kaku + kaku2 * 1) / 180 * Math.PI)
-            ay3 = ay + d4 * Math.Sin((kaku + kaku2 * 1) / 180 * Math.PI)
-            bx3 = bx + d4 * Math.Cos((180 + kaku - kaku2 * 1) / 180 * Math.PI)
-            by3 = by + d4 * Math.Sin((180 + kaku - kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            aay = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            bbx = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            bby = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
         Else
-            ax3 = ax + d4 * Math.Cos((kaku - kaku2 * 1) / 180 * Math.PI)
-            ay3 = ay + d4 * Math.Sin((kaku - kaku2 * 1) / 180 * Math.PI)
-            bx3 = bx + d4 * Math.Cos((180 + kaku + kaku2 * 1) / 180 * Math.PI)
-            by3 = by + d4 * Math.Sin((180 + kaku + kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            aay = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            bbx = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            bby = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
         End If
-        hx = (ax3 + bx3) / 2
-        hy = (ay3 + by3) / 2
-        syuturyoku(1) = hx
-        syuturyoku(2) = hy
+        ccx = (aax + bbx) / 2
+        ccy = (aay + bby) / 2
+        syuturyoku(1) = ccx
+        syuturyoku(2) = ccy
         Return syuturyoku
     End Function
     ''' <summary>
@@ -1227,34 +1227,34 @@ Public Class Form51
     ''' stretch or side shifts.
     ''' </summary>
     Function Senhyouji(ax As Integer, ay As Integer, bx As Integer, by As Integer, syurui As Integer) As Integer()
-        Dim kaku, kaku1, kaku2 As Single
-        Dim ax3, ay3, bx3, by3, mx, myy, seil, d3, d2, d4 As Integer
-        Dim hx, hy As Integer
+        Dim bb, kaku, kaku2 As Single
+        Dim aax, aay, bbx, bby, hei, tate, kyori, kyori5, kyori4, kyori3 As Integer
+        Dim ccx, ccy As Integer
         Dim syuturyoku(2) As Integer
-        mx = (ax + bx) / 2
-        myy = (ay + by) / 2
-        kaku = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
-        seil = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        d3 = seil / 7
-        d2 = seil * 2 / 7
-        d4 = seil * 3 / 7
-        kaku1 = Math.Abs(Math.Atan2(80, seil) * 180 / Math.PI)
-        kaku2 = Math.Abs(Math.Atan2(110, seil) * 180 / Math.PI)
+        hei = (ax + bx) / 2
+        tate = (ay + by) / 2
+        bb = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        kyori = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        kyori5 = kyori / 7
+        kyori4 = kyori * 2 / 7
+        kyori3 = kyori * 3 / 7
+        kaku = Math.Abs(Math.Atan2(80, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(110, kyori) * 180 / Math.PI)
         If syurui = 1 Then
-            ax3 = ax + d4 * Math.Cos((kaku + kaku2 * 1) / 180 * Math.PI)
-            ay3 = ay + d4 * Math.Sin((kaku + kaku2 * 1) / 180 * Math.PI)
-            bx3 = bx + d4 * Math.Cos((180 + kaku - kaku2 * 1) / 180 * Math.PI)
-            by3 = by + d4 * Math.Sin((180 + kaku - kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            aay = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            bbx = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            bby = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
         Else
-            ax3 = ax + d4 * Math.Cos((kaku - kaku2 * 1) / 180 * Math.PI)
-            ay3 = ay + d4 * Math.Sin((kaku - kaku2 * 1) / 180 * Math.PI)
-            bx3 = bx + d4 * Math.Cos((180 + kaku + kaku2 * 1) / 180 * Math.PI)
-            by3 = by + d4 * Math.Sin((180 + kaku + kaku2 * 1) / 180 * Math.PI)
+            aax = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            aay = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            bbx = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            bby = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
         End If
-        hx = (ax3 + bx3) / 2
-        hy = (ay3 + by3) / 2
-        syuturyoku(1) = hx
-        syuturyoku(2) = hy
+        ccx = (aax + bbx) / 2
+        ccy = (aay + bby) / 2
+        syuturyoku(1) = ccx
+        syuturyoku(2) = ccy
         Return syuturyoku
     End Function
     ''' <summary>

@@ -1209,37 +1209,37 @@ Public Class Form61
     Public Function Senlonghyouji(ax As Integer, ay As Integer, bx As Integer, by As Integer, syurui As Integer) As Integer()
         '点Ａより点Ｂの方が右上に位置している場合　syurui=1
         '点Ｂより点Ａの方が右上に位置している場合 　syurui=2
-        Dim bk, ssk1, ssk2 As Single
-        Dim tx3, ty3, tx4, ty4 As Integer
-        Dim nbx, nby As Integer
-        Dim tnax, tnay As Integer
-        Dim hr As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim hrr As Integer = hr / 7
-        Dim hrr1 As Integer = hr * 2 / 7
-        Dim hrr2 As Integer = hr * 3 / 7
+        Dim bb, kaku, kaku2 As Single
+        Dim aax, aay, bbx, bby As Integer
+        Dim ccx, ccy As Integer
+        Dim hei, tate As Integer
+        Dim kyori As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
         Dim myone(2) As Integer
 
-        tnax = (ax + bx) / 2
-        tnay = (ay + by) / 2
-        bk = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
-        ssk1 = Math.Abs(Math.Atan2(150, hr) * 180 / Math.PI)
-        ssk2 = Math.Abs(Math.Atan2(170, hr) * 180 / Math.PI)
+        hei = (ax + bx) / 2
+        tate = (ay + by) / 2
+        bb = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        kaku = Math.Abs(Math.Atan2(150, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(170, kyori) * 180 / Math.PI)
 
         If syurui = 1 Then
-            tx3 = ax + hrr2 * Math.Cos((bk + ssk2 * 1) / 180 * Math.PI)
-            ty3 = ay + hrr2 * Math.Sin((bk + ssk2 * 1) / 180 * Math.PI)
-            tx4 = bx + hrr2 * Math.Cos((180 + bk - ssk2 * 1) / 180 * Math.PI)
-            ty4 = by + hrr2 * Math.Sin((180 + bk - ssk2 * 1) / 180 * Math.PI)
+            aax = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            aay = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            bbx = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            bby = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
         Else
-            tx3 = ax + hrr2 * Math.Cos((bk - ssk2 * 1) / 180 * Math.PI)
-            ty3 = ay + hrr2 * Math.Sin((bk - ssk2 * 1) / 180 * Math.PI)
-            tx4 = bx + hrr2 * Math.Cos((180 + bk + ssk2 * 1) / 180 * Math.PI)
-            ty4 = by + hrr2 * Math.Sin((180 + bk + ssk2 * 1) / 180 * Math.PI)
+            aax = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            aay = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            bbx = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            bby = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
         End If
-        nbx = (tx3 + tx4) / 2
-        nby = (ty3 + ty4) / 2
-        myone(1) = nbx
-        myone(2) = nby
+        ccx = (aax + bbx) / 2
+        ccy = (aay + bby) / 2
+        myone(1) = ccx
+        myone(2) = ccy
 
         Return myone
 
@@ -1251,37 +1251,37 @@ Public Class Form61
     Public Function Senhyouji(ax As Integer, ay As Integer, bx As Integer, by As Integer, syurui As Integer) As Integer()
         '点Ａより点Ｂの方が右上に位置している場合　syurui=1
         '点Ｂより点Ａの方が右上に位置している場合 　syurui=2
-        Dim bk, ssk1, ssk2 As Single
-        Dim tx3, ty3, tx4, ty4 As Integer
-        Dim nbx, nby As Integer
-        Dim tnax, tnay As Integer
-        Dim hr As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
-        Dim hrr As Integer = hr / 7
-        Dim hrr1 As Integer = hr * 2 / 7
-        Dim hrr2 As Integer = hr * 3 / 7
+        Dim bb, kaku, kaku2 As Single
+        Dim aax, aay, bbx, bby As Integer
+        Dim ccx, ccy As Integer
+        Dim hei, tate As Integer
+        Dim kyori As Integer = Math.Sqrt((ax - bx) ^ 2 + (ay - by) ^ 2)
+        Dim kyori5 As Integer = kyori / 7
+        Dim kyori4 As Integer = kyori * 2 / 7
+        Dim kyori3 As Integer = kyori * 3 / 7
         Dim myone(2) As Integer
 
-        tnax = (ax + bx) / 2
-        tnay = (ay + by) / 2
-        bk = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
-        ssk1 = Math.Abs(Math.Atan2(80, hr) * 180 / Math.PI)
-        ssk2 = Math.Abs(Math.Atan2(110, hr) * 180 / Math.PI)
+        hei = (ax + bx) / 2
+        tate = (ay + by) / 2
+        bb = Math.Atan2(by - ay, bx - ax) * 180 / Math.PI
+        kaku = Math.Abs(Math.Atan2(80, kyori) * 180 / Math.PI)
+        kaku2 = Math.Abs(Math.Atan2(110, kyori) * 180 / Math.PI)
 
         If syurui = 1 Then
-            tx3 = ax + hrr2 * Math.Cos((bk + ssk2 * 1) / 180 * Math.PI)
-            ty3 = ay + hrr2 * Math.Sin((bk + ssk2 * 1) / 180 * Math.PI)
-            tx4 = bx + hrr2 * Math.Cos((180 + bk - ssk2 * 1) / 180 * Math.PI)
-            ty4 = by + hrr2 * Math.Sin((180 + bk - ssk2 * 1) / 180 * Math.PI)
+            aax = ax + kyori3 * Math.Cos((bb + kaku2 * 1) / 180 * Math.PI)
+            aay = ay + kyori3 * Math.Sin((bb + kaku2 * 1) / 180 * Math.PI)
+            bbx = bx + kyori3 * Math.Cos((180 + bb - kaku2 * 1) / 180 * Math.PI)
+            bby = by + kyori3 * Math.Sin((180 + bb - kaku2 * 1) / 180 * Math.PI)
         Else
-            tx3 = ax + hrr2 * Math.Cos((bk - ssk2 * 1) / 180 * Math.PI)
-            ty3 = ay + hrr2 * Math.Sin((bk - ssk2 * 1) / 180 * Math.PI)
-            tx4 = bx + hrr2 * Math.Cos((180 + bk + ssk2 * 1) / 180 * Math.PI)
-            ty4 = by + hrr2 * Math.Sin((180 + bk + ssk2 * 1) / 180 * Math.PI)
+            aax = ax + kyori3 * Math.Cos((bb - kaku2 * 1) / 180 * Math.PI)
+            aay = ay + kyori3 * Math.Sin((bb - kaku2 * 1) / 180 * Math.PI)
+            bbx = bx + kyori3 * Math.Cos((180 + bb + kaku2 * 1) / 180 * Math.PI)
+            bby = by + kyori3 * Math.Sin((180 + bb + kaku2 * 1) / 180 * Math.PI)
         End If
-        nbx = (tx3 + tx4) / 2
-        nby = (ty3 + ty4) / 2
-        myone(1) = nbx
-        myone(2) = nby
+        ccx = (aax + bbx) / 2
+        ccy = (aay + bby) / 2
+        myone(1) = ccx
+        myone(2) = ccy
 
         Return myone
 
